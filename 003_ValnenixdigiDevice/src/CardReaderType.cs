@@ -1,0 +1,8 @@
+namespace Valnenix.digiDevice
+{
+	public enum CardReaderType
+	{
+		digicard,
+		PCSC
+	}
+}

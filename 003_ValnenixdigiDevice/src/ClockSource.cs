@@ -1,0 +1,10 @@
+namespace Valnenix.digiDevice
+{
+	public enum ClockSource
+	{
+		Default = -1,
+		TachographUnit,
+		GPS,
+		Server
+	}
+}

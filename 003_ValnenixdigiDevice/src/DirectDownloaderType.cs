@@ -1,0 +1,8 @@
+namespace Valnenix.digiDevice
+{
+	public enum DirectDownloaderType
+	{
+		SerialBluetooth,
+		BluetoothLE
+	}
+}

@@ -1,0 +1,9 @@
+namespace Valnenix.digiDevice
+{
+	public enum FileSystem
+	{
+		Unknown,
+		Original,
+		SD
+	}
+}

@@ -1,0 +1,4 @@
+namespace Valnenix.digiDevice
+{
+	public delegate void FileTransferCompleteEventHandler(object sender, FileTransferCompleteEventArgs e);
+}

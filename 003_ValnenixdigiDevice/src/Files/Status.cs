@@ -1,0 +1,12 @@
+using System;
+
+namespace Valnenix.digiDevice.Files
+{
+	[Flags]
+	public enum Status
+	{
+		Archived = 0x10,
+		RemoteArchived = 0x20,
+		Analysed = 0x80
+	}
+}

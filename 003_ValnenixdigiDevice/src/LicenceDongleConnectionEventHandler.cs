@@ -1,0 +1,4 @@
+namespace Valnenix.digiDevice
+{
+	public delegate void LicenceDongleConnectionEventHandler(object sender, LicenceDongleConnectionEventArgs e);
+}

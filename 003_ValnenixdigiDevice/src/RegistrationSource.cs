@@ -1,0 +1,9 @@
+namespace Valnenix.digiDevice
+{
+	public enum RegistrationSource
+	{
+		Default = -1,
+		Manual,
+		TachographUnit
+	}
+}

@@ -1,0 +1,9 @@
+namespace Valnenix.digiDevice
+{
+	public enum ServerTypes
+	{
+		digiCentral,
+		digiFFS,
+		digiConnect
+	}
+}

@@ -1,0 +1,4 @@
+namespace Valnenix.digiDevice
+{
+	internal delegate void SetConfiguration(byte[] data);
+}

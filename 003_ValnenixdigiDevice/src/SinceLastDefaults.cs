@@ -1,0 +1,8 @@
+namespace Valnenix.digiDevice
+{
+	public enum SinceLastDefaults : byte
+	{
+		All = 0x00,
+		LastNinetyDays = 0xFF
+	}
+}
