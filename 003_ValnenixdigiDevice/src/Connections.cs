@@ -77,8 +77,12 @@ namespace Valnenix.digiDevice
         /// </summary>
         static Connections()
         {
+            // RegisterDeviceNotification is Windows' own; elsewhere (Mono) the messages come unregistered.
+            if (Environment.OSVersion.Platform == PlatformID.Win32NT)
+            {
             handleHIDDeviceNotification = RegisterDevice(new Guid("{4d1e55b2-f16f-11cf-88cb-001111000030}"));
             handleSCDeviceNotification = RegisterDevice(new Guid("{50dd5230-ba8a-11d1-bf5d-0000f805f530}"));
+            }
 
             ObveRix.Utilities.MessageEvents.WatchMessage(WM_DEVICECHANGE);
             ObveRix.Utilities.MessageEvents.MessageReceived += MessageEvents_MessageReceived;

@@ -145,7 +145,7 @@ namespace Valnenix.digiDevice
 			}
 		}
 
-		public String ConnectionPath
+		public string ConnectionPath
 		{
 			get
 			{

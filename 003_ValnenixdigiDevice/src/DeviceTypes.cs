@@ -31,6 +31,7 @@ namespace Valnenix.digiDevice
 		digivu3,
 		CBMod,
 		vTach,
-		vTachDriverKey = 53
+		vTachDriverKey = 53,
+		digitachoVU2 = digivu2
 	}
 }

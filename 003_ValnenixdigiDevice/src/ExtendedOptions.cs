@@ -11,6 +11,8 @@ namespace Valnenix.digiDevice
 		InstantUpload = 0x10,
 		SuppressAnalysis = 0x20,
 		RequireConnection = 0x40,
-		DisableCompanyCard = 0x80
+		DisableCompanyCard = 0x80,
+		DriverCard = DownloadTREP06,
+		Special = DownloadVDOAdditional
 	}
 }

@@ -30,6 +30,9 @@ namespace Valnenix.digiDevice
 		UsesWiFiAdaptor,
 		UsesWiFiScan,
 		ChooseServerType,
-		PrepareForStoneridgeSmart2
+		PrepareForStoneridgeSmart2,
+		DigitalSignature,
+		DriverCardSlotSelect,
+		DownloadDateRange = VUDownloadDateRange
 	}
 }

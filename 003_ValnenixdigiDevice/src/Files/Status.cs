@@ -7,6 +7,8 @@ namespace Valnenix.digiDevice.Files
 	{
 		Archived = 0x10,
 		RemoteArchived = 0x20,
-		Analysed = 0x80
+		Analysed = 0x80,
+		Hidden = 0x40,
+		ReadOnly = Archived
 	}
 }

@@ -11,6 +11,9 @@ namespace Valnenix.digiDevice.Files
 		Custom = 0x0C,
 		PortableFirmware = 0x0B,
 		UpgradeFirmware = 0x0E,
-		LastKnownGoodFirmware = 0x0F
+		LastKnownGoodFirmware = 0x0F,
+		Firmware = UpgradeFirmware,
+		EF = DriverCard,
+		DDD = VehicleUnit
 	}
 }
