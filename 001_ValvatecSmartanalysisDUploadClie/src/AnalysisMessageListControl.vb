@@ -73,10 +73,10 @@ Public Class AnalysisMessageListControl
             ' Both ends compare by day only and are inclusive: from 3 March 14:00 to 5 March 09:00
             ' keeps every message dated 3, 4 or 5 March. Every message must have a
             ' MessageDateTime, since .Value throws on an empty one.
-            Me.MessageBindingSource.DataSource = From msg In _Messages
+            Me.MessageBindingSource.DataSource = (From msg In _Messages
                                                  Where msg.MessageDateTime.Value.Date >= fromDatetmp.Date And msg.MessageDateTime.Value.Date <= toDatetmp.Date
                                                  Order By msg.MessageDateTime.Value Ascending
-                                                 Select msg
+                                                 Select msg).ToList()
         Else
             Me.MessageBindingSource.Clear()
         End If

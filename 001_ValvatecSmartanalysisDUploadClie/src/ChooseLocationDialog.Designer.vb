@@ -64,7 +64,7 @@ Partial Class ChooseLocationDialog
         Me.LocationComboBox.DisplayMember = "Name"
         resources.ApplyResources(Me.LocationComboBox, "uiCboLocationList")
         Me.LocationComboBox.Name = "uiCboLocationList"
-        Me.LocationComboBox.ValueMember = "Id"
+        Me.LocationComboBox.ValueMember = "DepotId"
         Me.LocationComboBox.VisualStyle = Janus.Windows.UI.VisualStyle.Office2007
         '
         'DepotsBindingSource

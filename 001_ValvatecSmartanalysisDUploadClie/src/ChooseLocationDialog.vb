@@ -31,13 +31,13 @@ Public Class ChooseLocationDialog
         'If it is not an internal installation
         If Not UploadClientApp.Controller.isInternalLanvirel() Then
 
-            Dim ope = UploadClientApp.Controller.GetCurrentOperator.OperatorDepotInfos.Values
+            Dim ope = UploadClientApp.Controller.EnsureServicesManager().OperatorDepotInfos.Values
 
             'we want to sort them
             Dim sorted = From depot As Library.DigitalSmartManagerWcf.DepotInfo In DirectCast(ope, System.Collections.Generic.IEnumerable(Of Library.DigitalSmartManagerWcf.DepotInfo)).AsEnumerable()
                          Order By depot.Name
 
-            DepotsBindingSource.DataSource = sorted
+            DepotsBindingSource.DataSource = sorted.ToList()
             If LocationComboBox.Items.Count > 0 Then
                 LocationComboBox.SelectedIndex = 0
             End If

@@ -183,7 +183,7 @@ Partial Class DownloadForm
         '_uiDriverCardSummaryControl
         '
         Me._uiDriverCardSummaryControl.DownloadInfo = Nothing
-        Me._uiDriverCardSummaryControl.LayoutKey = ""
+        Me._uiDriverCardSummaryControl.LayoutKey = "CardAndManual"
         resources.ApplyResources(Me._uiDriverCardSummaryControl, "_uiDriverCardSummaryControl")
         Me._uiDriverCardSummaryControl.Name = "_uiDriverCardSummaryControl"
         '
@@ -284,7 +284,7 @@ Partial Class DownloadForm
         '_uiMessageSummaryControl
         '
         resources.ApplyResources(Me._uiMessageSummaryControl, "_uiMessageSummaryControl")
-        Me._uiMessageSummaryControl.SetMessages(CType(Nothing, System.Collections.Generic.List(Of Valvatec.SmartanalysisD.UploadClient.Library.DigitalSmartManagerWcf.MessageInfo)))
+        Me._uiMessageSummaryControl.Messages = CType(Nothing, System.Collections.Generic.List(Of Valvatec.SmartanalysisD.UploadClient.Library.DigitalSmartManagerWcf.MessageInfo))
         Me._uiMessageSummaryControl.Name = "_uiMessageSummaryControl"
         '
         '_uiLocationPanel

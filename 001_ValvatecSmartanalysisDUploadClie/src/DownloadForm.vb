@@ -85,7 +85,7 @@ Friend Class DownloadForm
         End If
 
         If mController.GetMessages2() IsNot Nothing Then
-            Me._uiMessageSummaryControl.SetMessages(mController.GetMessages2())
+            Me._uiMessageSummaryControl.Messages = mController.GetMessages2()
         End If
         ' Sets the initial card and VU headings from the devices' current state. Without this, the
         ' panels would keep their designer text until the first monitoring change event.
@@ -126,7 +126,7 @@ Friend Class DownloadForm
 
 #Region "Private methods"
 
-    Private Sub mController_AgencyDriverSettingsChangedEvent(ByVal pAgencyDriverSettings As AgencyDriverSettingsEventArgs) Handles mController.AgencyDriverSettingsChanged
+    Private Sub mController_AgencyDriverSettingsChangedEvent(ByVal pAgencyDriverSettings As AgencyDriverSettingsEventArgs) Handles mController.AgencyDriverModeChanged
         _uiBtnSelectShifts.Checked = pAgencyDriverSettings.AskDriverTypeAfterEachCardRead
     End Sub
 
@@ -272,7 +272,7 @@ Friend Class DownloadForm
                         mandatoryMessages.Add(info)
                     End If
                 Next
-                messageViewForm.SetMessages(mandatoryMessages)
+                messageViewForm.Messages = mandatoryMessages
 
                 messageViewForm.ShowDialog(Me)
             End If
@@ -285,7 +285,7 @@ Friend Class DownloadForm
     End Sub
 
     Public Sub RefreshMessages()
-        Me._uiMessageSummaryControl.SetMessages(mController.GetMessages2())
+        Me._uiMessageSummaryControl.Messages = mController.GetMessages2()
         Me._uiMessageSummaryControl.RefreshMessages()
     End Sub
 

@@ -181,7 +181,7 @@ Partial Class DriverCardDownloadForm
           .DepotId = Me._selectedShiftsDriverCardDownloadInfo.DownloadDepotId, _
           .DigitalFileContents = Me._selectedShiftsDriverCardDownloadInfo.DriverCardMasterFile.Contents, _
           .OriginalFilename = Me._selectedShiftsDriverCardDownloadInfo.OriginalFilename, _
-          .SourceDeviceType = DigitalSmartManagerWcf.SourceDeviceType.Reader, _
+          .SourceDeviceType = 1, _
           .UserId = mController.EnsureServicesManager().LoggedOnUserId, _
           .IsAgencyDriver = Me._uiSelectShiftsControl.DriverCardInfo.IsAgencyDriver _
         }
@@ -194,7 +194,7 @@ Partial Class DriverCardDownloadForm
           .DepotId = Me._selectedShiftsDriverCardDownloadInfo.DownloadDepotId, _
           .DigitalFileContents = Me._selectedShiftsDriverCardDownloadInfo.DriverCardMasterFile.Contents, _
           .OriginalFilename = Me._selectedShiftsDriverCardDownloadInfo.OriginalFilename, _
-          .SourceDeviceType = DigitalSmartManagerWcf.SourceDeviceType.Reader, _
+          .SourceDeviceType = 1, _
           .UserId = mController.EnsureServicesManager().LoggedOnUserId, _
           .IsAgencyDriver = Me._uiSelectShiftsControl.DriverCardInfo.IsAgencyDriver _
         }
@@ -205,7 +205,7 @@ Partial Class DriverCardDownloadForm
           .DepotId = Me._selectedShiftsDriverCardDownloadInfo.DownloadDepotId, _
           .DigitalFileContents = Me._selectedShiftsDriverCardDownloadInfo.DriverCardMasterFile.Contents, _
           .OriginalFilename = Me._selectedShiftsDriverCardDownloadInfo.OriginalFilename, _
-          .SourceDeviceType = DigitalSmartManagerWcf.SourceDeviceType.Reader, _
+          .SourceDeviceType = 1, _
           .TachoRecordInfos = Utilities.GetTachoRecordInfoArray(Me._uiSelectShiftsControl.GetSelectedRecords()), _
           .UserId = mController.EnsureServicesManager().LoggedOnUserId, _
           .IsAgencyDriver = Me._uiSelectShiftsControl.DriverCardInfo.IsAgencyDriver, _
@@ -254,7 +254,7 @@ Partial Class DriverCardDownloadForm
     ' In agency-driver or mandate-select-shifts mode, closing without a queued upload asks first.
     ' Answering Yes cancels the close and keeps the dialog open. Any other answer lets it close.
     If (mController.GetAgencyDriverMode() AndAlso Not mUploadQueued) Or (mController.GetMandateSelectShifts() AndAlso Not mUploadQueued) Then
-      Dim result = MessageBox.Show(String.Format(Library.Properties.Resources.MSG_ASK_DISCARD_DOWNLOAD, UploadClientApp.AgencyDriverCardDefinition.ExtractedFilePrefix), UploadClientApp.MessageCaption, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+      Dim result = MessageBox.Show(String.Format(Library.Properties.Resources.MSG_ASK_DISCARD_DOWNLOAD, String.Empty), UploadClientApp.MessageCaption, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
       If result = DialogResult.Yes Then
         e.Cancel = True
       End If

@@ -13,7 +13,7 @@ Public Class MessageDisplayControl
         Me.ReadCheckBox.Text = Library.Properties.Resources.LABEL_HAVE_READ_MESSAGE
         Me.AcknowledgeButton.Text = Library.Properties.Resources.WORD_ACKNOWLEDGE
 
-        If UploadClientApp.Controller.AcknowledgedMessage.Contains(msgInfo.UserMessageId) Then
+        If UploadClientApp.Controller.GetDeadLetterRequestIds().Contains(msgInfo.UserMessageId) Then
             ' Checking the box raises CheckedChanged, which enables the button, so the button is
             ' disabled after this line.
             Me.ReadCheckBox.Checked = True
@@ -43,13 +43,13 @@ Public Class MessageDisplayControl
 
     Private Sub btnAcknowledge_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AcknowledgeButton.Click
         Dim iUserMessgeID = _msgInfo.UserMessageId
-        Dim resp = UploadClientApp.Controller.UploadService.AcknowledgeMessage(_msgInfo.UserMessageId)
+        Dim resp = UploadClientApp.Controller.EnsureServicesManager().AcknowledgeMessage(_msgInfo.UserMessageId)
         If resp.Sucessfull Then
             Me.AcknowledgeButton.Enabled = False
             Me.ReadCheckBox.Enabled = False
         End If
         ' The ID is recorded and saved whatever the service reply.
-        UploadClientApp.Controller.AcknowledgedMessage.Add(_msgInfo.UserMessageId)
+        UploadClientApp.Controller.GetDeadLetterRequestIds().Add(_msgInfo.UserMessageId)
         UploadClientApp.Controller.SaveAcknowloedgedMessages()
     End Sub
 

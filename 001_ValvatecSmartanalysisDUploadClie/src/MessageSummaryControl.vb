@@ -11,12 +11,12 @@ Public Class MessageSummaryControl
 
     Private Sub MessageSummaryControl_Load(sender As Object, e As EventArgs) Handles Me.Load
         If Messages IsNot Nothing Then
-            MessageBindingSource.DataSource = UploadClientApp.Controller.MessagesOnServer
+            MessageBindingSource.DataSource = UploadClientApp.Controller.GetMessages2()
         End If
     End Sub
 
     Public Sub RefreshMessages()
-        MessageBindingSource.DataSource = UploadClientApp.Controller.MessagesOnServer
+        MessageBindingSource.DataSource = UploadClientApp.Controller.GetMessages2()
 
         MessageGrid.Refresh()
         ' Row 0 is selected only when rows exist.
@@ -52,12 +52,12 @@ Public Class MessageSummaryControl
 
             If (_currentMessageForm IsNot Nothing) Then
                 _currentMessageForm = New MessagesForm
-                _currentMessageForm.SetMessages(New List(Of MessageInfo)())
+                _currentMessageForm.Messages = New List(Of MessageInfo)()
             End If
 
 
-            _currentMessageForm.SetMessages(UploadClientApp.Controller.MessagesOnServer)
-            _currentMessageForm.SetSelectedMessage(CType(e.Row.DataRow, MessageInfo))
+            _currentMessageForm.Messages = UploadClientApp.Controller.GetMessages2()
+            _currentMessageForm.SelectedMessage = CType(e.Row.DataRow, MessageInfo)
             _currentMessageForm.ShowDialog()
 
             CType(FindForm(), DownloadForm)._messageTimer.Start()

@@ -272,7 +272,7 @@ Partial Class PreShiftCheckControl
         '_uiDriverCardSummaryControl
         '
         Me.DriverCardSummary.DownloadInfo = Nothing
-        Me.DriverCardSummary.LayoutKey = "_uiDriverCardSummaryControl.FixedWeekStart"
+        Me.DriverCardSummary.LayoutKey = "CardAndManual"
         resources.ApplyResources(Me.DriverCardSummary, "_uiDriverCardSummaryControl")
         Me.DriverCardSummary.Name = "_uiDriverCardSummaryControl"
         '

@@ -47,7 +47,7 @@ Partial Friend Class SettingsForm
            If Not mController.GetUseDigiVu() Then
                uiTabPageDevices.TabVisible = False
            Else
-               mValnenixVUReader = mController.GetValnenixReader()
+               mValnenixVUReader = mController.GetValnenixDevice()
            End If
 
            lblProductVersion.Text = UploadClientApp.Copyright
@@ -168,10 +168,10 @@ Partial Friend Class SettingsForm
 
                    ' When disconnected, the groups are disabled and the identity labels cleared,
                    ' so no values from an earlier device stay on screen.
-                   If (mController.GetValnenixDevice().ConnectionState = Net.ConnectionState.Connected) Then
+                   If (mController.GetValnenixDevice().ConnectionState = ConnectionState.Connected) Then
 
                        ' Retrieve information from the device and fields on screen.
-                       Dim device As Valnenix.digiDevice.Device = mController.GetValnenixReader().CurrentDevice
+                       Dim device As Valnenix.digiDevice.Device = mController.GetValnenixDevice().CurrentDevice
 
                        ' Get current configuration
                        config = device.DeviceConfiguration
@@ -384,7 +384,7 @@ Partial Friend Class SettingsForm
                    ' Any exception while reading the identity is dropped, and the labels keep
                    ' their previous text.
                    Try
-                       If (mController.GetValnenixDevice().ConnectionState = Valvatec.Net.ConnectionState.Connected) Then
+                       If (mController.GetValnenixDevice().ConnectionState = ConnectionState.Connected) Then
 
                            ' Retrieve information from the device and fields on screen.
                            Dim device As Valnenix.digiDevice.Device = mController.GetValnenixDevice().CurrentDevice
@@ -552,8 +552,8 @@ Partial Friend Class SettingsForm
 
 	Private Sub uibtnApplySettings_Click(sender As System.Object, e As System.EventArgs) Handles uibtnApplySettings.Click
            ' Apply does nothing when the device is not connected.
-           If (mController.GetValnenixDevice().ConnectionState = Net.ConnectionState.Connected) Then
-               Dim device As Valnenix.digiDevice.Device = mController.GetValnenixReader().CurrentDevice
+           If (mController.GetValnenixDevice().ConnectionState = ConnectionState.Connected) Then
+               Dim device As Valnenix.digiDevice.Device = mController.GetValnenixDevice().CurrentDevice
                If (device.IsFeatureSupported(Valnenix.digiDevice.Feature.DigitalSignature)) Then
                    SaveNewSettings(device)
                Else
@@ -628,7 +628,7 @@ Partial Friend Class SettingsForm
 
        Private Sub uibtnFirmware_Click_1(sender As System.Object, e As System.EventArgs) Handles uibtnFirmware.Click
 
-           If (mController.GetValnenixDevice().ConnectionState = Net.ConnectionState.Connected) Then
+           If (mController.GetValnenixDevice().ConnectionState = ConnectionState.Connected) Then
 
                ' Any exception during the firmware steps ends the handler without a message.
                Try

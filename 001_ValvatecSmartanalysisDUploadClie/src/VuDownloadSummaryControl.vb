@@ -32,7 +32,7 @@ Public Class VuDownloadSummaryControl
     ''' </summary>
     Public Sub LoadDownloads()
         If Not Me.InvokeRequired Then
-            _uiDownloadsBindingSource.DataSource = UploadClientApp.Controller.VuDownloads
+            _uiDownloadsBindingSource.DataSource = UploadClientApp.Controller.GetDownloads()
 
             If (_uiDownloadsBindingSource IsNot Nothing) Then
                 _uiGrdFileList.Refetch()

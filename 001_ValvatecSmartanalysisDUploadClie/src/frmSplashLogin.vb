@@ -29,7 +29,7 @@ Public Class frmSplashLogin
             ' Cleared so LoginError reflects only the latest attempt.
             _Exception = Nothing
 
-            Dim authResult As AuthenticateUserResult = UploadClientApp.Controller.AuthenticateUser(UsernameBox.Text.Trim(), PasswordBox.Text.Trim(), Not DiagnosticsChecked)
+            Dim authResult As AuthenticateUserResult = UploadClientApp.Controller.AuthenticateUser2(UsernameBox.Text.Trim(), PasswordBox.Text.Trim(), Not DiagnosticsChecked)
             If authResult.IsAuthenticated Then
                 DialogResult = DialogResult.OK
                 Close()
@@ -51,7 +51,7 @@ Public Class frmSplashLogin
                 Close()
                 Return
             Else
-                UploadClientApp.Controller.Log.LogException(ex, String.Empty, "A1A10D6C-076C-45FB-81EB-FE14201FF409")
+                UploadClientApp.Controller.EnsureServicesManager().LogException(ex, String.Empty, "A1A10D6C-076C-45FB-81EB-FE14201FF409")
                 MessageBox.Show(Me, Valvatec.SmartanalysisD.UploadClient.Library.Properties.Resources.MSG_LOGIN_FAILED_PROBLEM, UploadClientApp.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End If
         End Try
@@ -139,13 +139,13 @@ Public Class frmSplashLogin
                     Dim splash_check As New frmSplashSystemCheck()
                     ' The don't-show option is offered only once the fixed cutoff day has been
                     ' reached.
-                    splash_check.SetDontShowVisible(Date.Compare(Date.Now, New Date(2021, 6, 14)) >= 0)
+                    splash_check.UseNotShowAgain = Date.Compare(Date.Now, New Date(2021, 6, 14)) >= 0
 
                     splash_check.ShowDialog(parent)
 
                     ' Read the checkbox before Dispose. Ticking "don't show" makes the result
                     ' False, which becomes SystemCheckPassed.
-                    result = Not splash_check.GetDontShowCheckBox.Checked
+                    result = Not splash_check.UseNotShowAgain
                     splash_check.Dispose()
 
                 End If

@@ -13,7 +13,7 @@ Public Class frmSplashSystemCheck
 
     Public Sub New()
         InitializeComponent()
-        Me.label1.Text = String.Format(Resources.System_Check_Form_Text, UploadClientApp.Copyright, Application.ProductVersion.ToString)
+        Me.label1.Text = String.Format(My.Resources.System_Check_Form_Text, UploadClientApp.Copyright, Application.ProductVersion.ToString)
     End Sub
 
     Private Sub label3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles label3.Click

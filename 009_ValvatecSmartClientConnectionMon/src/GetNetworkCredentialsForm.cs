@@ -21,7 +21,7 @@ namespace Valvatec.SmartClient.ConnectionMonitor
 		{
 			//This call is required by the Windows Form Designer.
 			InitializeComponent();
-			System.Drawing.Icon Icon = System.Drawing.Icon.ExtractAssociatedIcon(Assembly.GetEntryAssembly().CodeBase.Replace("file:///", "").Replace("/", "\\"));
+			System.Drawing.Icon Icon = System.Drawing.Icon.ExtractAssociatedIcon(Assembly.GetEntryAssembly().Location);
 			// This runs after InitializeComponent, so the configured title replaces the one
 			// applied from resources.
 			if (Valvatec.SmartClient.ConnectionMonitor.Properties.Settings.Default["webProxyCredentialsFormHeader"] != null)

@@ -691,7 +691,7 @@ SetChooseLocation:
                     End If
 
                     'Re-queue items in the dead-letter database table
-                    Me.mUploadClientServicesManager.RequeueDeadLetterRequests()
+                    If Not IsDemoMode() Then Me.mUploadClientServicesManager.RequeueDeadLetterRequests()
 
                     'set the flag so the system will respond to changes in the user settings
                     guiStarted = True
@@ -995,7 +995,7 @@ SetChooseLocation:
             UploadClientApp.WriteTrace("Downloader.ShowMainForm()")
             If EnsureServicesManager().IsAuthenticated Then
                 'Bring the Downloader to the front including un minimizing it
-                Me.downloadForm.Invoke(New Notifier(Sub()
+                Me.downloadForm.Invoke(New MethodInvoker(Sub()
                                                         Me.downloadForm.TopLevel = True
                                                         Me.downloadForm.WindowState = Me.downloadForm.PreviousWindowState
                                                         Me.downloadForm.Show()
@@ -1555,6 +1555,27 @@ SetChooseLocation:
         Public Sub SetDeadLetterRequestIds(ByVal value As List(Of Long))
             Me.deadLetterRequestIds = value
         End Sub
+
+        ''' <summary>
+        ''' Ids of the messages whose file was exported. Nothing adds to it yet, so the message grid
+        ''' keeps the default export icon.
+        ''' </summary>
+        Friend ReadOnly UserMessageIdExported As New List(Of Long)
+
+        ''' <summary>
+        ''' The acknowledged ids stay in memory until LoadMessages reloads the messages, whose status
+        ''' then comes from the server, so there is nothing to write.
+        ''' </summary>
+        Friend Sub SaveAcknowloedgedMessages()
+        End Sub
+
+        ''' <summary>
+        ''' No setting marks an internal installation, so the location dialog lists the operator's
+        ''' depots.
+        ''' </summary>
+        Friend Function isInternalLanvirel() As Boolean
+            Return False
+        End Function
 
         Public Function GetMessageCheckInterval() As Integer
             Return Me.messageCheckInterval

@@ -148,13 +148,16 @@ Namespace My
             End Set
         End Property
         
-        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("True")>  _
-        Public ReadOnly Property allowShowConnectionMessages() As Boolean
+        Public Property allowShowConnectionMessages() As Boolean
             Get
                 Return CType(Me("allowShowConnectionMessages"),Boolean)
             End Get
+            Set
+                Me("allowShowConnectionMessages") = value
+            End Set
         End Property
         
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
