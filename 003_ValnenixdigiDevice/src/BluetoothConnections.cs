@@ -1,5 +1,8 @@
 using System;
+using System.Collections.Concurrent;
+using System.IO;
 using System.IO.Ports;
+using System.Threading;
 using System.Threading.Tasks;
 using Valnenix.Files;
 using Valnenix.System;
@@ -88,11 +91,14 @@ namespace Valnenix.digiDevice
 	}
 
 	/// <summary>
-	/// A downloader reached through the serial port of its Bluetooth serial profile.
+	/// A downloader reached through the serial port of its Bluetooth serial profile. A reader thread
+	/// queues what comes in, so that a reply can be waited for with a timeout.
 	/// </summary>
 	internal class SerialBluetoothConnection : BluetoothConnectionBase
 	{
 		private SerialPort port;
+		private Stream input, output;
+		private BlockingCollection<byte> received;
 
 		public SerialBluetoothConnection(string comPort)
 			: base(comPort)
@@ -103,46 +109,75 @@ namespace Valnenix.digiDevice
 		{
 			try
 			{
-				port = new SerialPort(ConnectionPath, 115200) { ReadTimeout = DeviceManager.Settings.SerialPortDefaultRequestTimeout * 1000 };
-				port.Open();
+				if (Environment.OSVersion.Platform == PlatformID.Unix)
+				{
+					// Here the port is a character device (rfcomm, or one end of a pty pair) read as a file:
+					// the serial port class sets modem lines that a pty lacks.
+					input = new FileStream(ConnectionPath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite, 1);
+					output = new FileStream(ConnectionPath, FileMode.Open, FileAccess.Write, FileShare.ReadWrite, 1);
+				}
+				else
+				{
+					port = new SerialPort(ConnectionPath, 115200);
+					port.Open();
+					input = output = port.BaseStream;
+				}
+				Stream reading = input;
+				BlockingCollection<byte> queue = received = new BlockingCollection<byte>();
+				new Thread(() =>
+				{
+					try
+					{
+						for (int b; (b = reading.ReadByte()) >= 0; )
+							queue.Add((byte)b);
+					}
+					catch (Exception)
+					{
+					}
+				}) { IsBackground = true }.Start();
 				return Task.FromResult(true);
 			}
 			catch (Exception)
 			{
-				port = null;
+				Disconnect();
 				return Task.FromResult(false);
 			}
 		}
 
 		public override void Disconnect()
 		{
+			if (input != null)
+				input.Dispose();
+			if (output != null)
+				output.Dispose();
 			if (port != null)
 				port.Close();
 			port = null;
+			input = output = null;
 		}
 
 		protected override Task Write(byte[] data)
 		{
-			if (port == null)
+			if (output == null)
 				throw new ConnectionClosedException();
-			port.Write(data, 0, data.Length);
+			// What came unasked (the VU's answers to requests sent without waiting) is not the reply to this.
+			byte unasked;
+			while (received.TryTake(out unasked))
+			{
+			}
+			output.Write(data, 0, data.Length);
+			output.Flush();
 			return Task.CompletedTask;
 		}
 
 		protected override Task<byte[]> Read(int count)
 		{
-			if (port == null)
+			if (input == null)
 				throw new ConnectionClosedException();
 			byte[] buffer = new byte[count];
-			try
-			{
-				for (int offset = 0; offset < count; )
-					offset += port.Read(buffer, offset, count - offset);
-			}
-			catch (TimeoutException)
-			{
-				throw new AcknowledgeTimeoutException();
-			}
+			for (int offset = 0; offset < count; offset++)
+				if (!received.TryTake(out buffer[offset], DeviceManager.Settings.SerialPortDefaultRequestTimeout * 1000))
+					throw new AcknowledgeTimeoutException();
 			return Task.FromResult(buffer);
 		}
 	}

@@ -40,14 +40,23 @@ namespace Valnenix.digiDevice
 
 		public bool SelectDFTachograph_G1()
 		{
-			appendix = 0;
-			return Select(0x04, TachographAid_G1);
+			return SelectDF(TachographAid_G1, 0);
 		}
 
 		public bool SelectDFTachograph_G2()
 		{
-			appendix = 2;
-			return Select(0x04, TachographAid_G2);
+			return SelectDF(TachographAid_G2, 2);
+		}
+
+		/// <summary>
+		/// A directory that the card lacks leaves the one selected before, and the appendix of its files.
+		/// </summary>
+		private bool SelectDF(byte[] aid, byte generationAppendix)
+		{
+			bool selected = Select(0x04, aid);
+			if (selected)
+				appendix = generationAppendix;
+			return selected;
 		}
 
 		/// <summary>
@@ -91,14 +100,28 @@ namespace Valnenix.digiDevice
 				return data.ToBytes();
 			while (data.Length < 0x8000)
 			{
-				byte[] response = Transmit(new byte[] { 0x00, 0xB0, (byte)(data.Length >> 8), (byte)data.Length, 0xFF });
-				if (!IsOK(response))
+				byte[] response = ReadBinary(data.Length, 0xFF);
+				// Wrong length: fewer bytes are left than asked for, so the most the card gives is searched for.
+				if (response.Length == 2 && response[0] == 0x67 && response[1] == 0x00)
+				{
+					int left = 0;
+					for (int step = 0x80; step > 0; step >>= 1)
+						if (IsOK(ReadBinary(data.Length, left + step)))
+							left += step;
+					response = ReadBinary(data.Length, left);
+				}
+				if (!IsOK(response) || response.Length == 2)
 					break;
 				data.Append(response, response.Length - 2);
 				if (response.Length - 2 < 0xFF)
 					break;
 			}
 			return data.ToBytes();
+		}
+
+		private byte[] ReadBinary(int offset, int length)
+		{
+			return Transmit(new byte[] { 0x00, 0xB0, (byte)(offset >> 8), (byte)offset, (byte)length });
 		}
 
 		/// <summary>

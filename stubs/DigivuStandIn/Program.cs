@@ -1,7 +1,9 @@
 // Stand-in for a digivu download device (no hardware here): listens on 127.0.0.1:PORT, greets each
 // connection with its USB identity line (see stubs/ObveRix Hid) and then answers the 0x55 frames of the
-// digiDevice protocol, with FOLDER as its SD card.
+// digiDevice protocol, with FOLDER as its SD card. With --card it is a digicard reader holding the driver card of
+// that download file (.ddd); with --licence-dongle a licence dongle that holds no licence and signs nothing.
 // Usage: mono DigivuStandIn.exe PORT FOLDER [--serial 19000123] [--version 2.10A] [--blocks 254] [--mass-storage]
+//        [--card FILE | --licence-dongle]
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -28,6 +30,9 @@ namespace DigivuStandIn
         private static int port;
         private static string folder, serial = "19000123", version = "2.10A";
         private static int blocks = 254;
+        private static string product = "0b00\tdigivu2";
+        private static CardEmulator.TachographCard card;
+        private static bool dongle;
 
         public static void Main(string[] args)
         {
@@ -41,6 +46,8 @@ namespace DigivuStandIn
                     case "--version": version = args[++i]; break;
                     case "--blocks": blocks = int.Parse(args[++i]); break;
                     case "--mass-storage": sections[2] = MassStorage(true); break;
+                    case "--card": card = new CardEmulator.TachographCard(args[++i]); product = "0c00\tdigicard"; Serial(args, "11000123"); break;
+                    case "--licence-dongle": dongle = true; product = "0e00\tlicence dongle"; Serial(args, "30000123"); break;
                 }
             }
             sections[1] = Concat(Pad(Encoding.ASCII.GetBytes(serial), 26), Time(new DateTime(2020, 1, 15, 0, 0, 0, DateTimeKind.Utc)));
@@ -54,6 +61,13 @@ namespace DigivuStandIn
             Listen();
             Console.WriteLine("digivu {0} listening on 127.0.0.1:{1}, SD card {2}", serial, port, folder);
             Thread.Sleep(Timeout.Infinite);
+        }
+
+        /// <summary>A digicard's or dongle's serial begins with its device type, unless --serial gives one.</summary>
+        private static void Serial(string[] args, string standard)
+        {
+            if (!args.Contains("--serial"))
+                serial = standard;
         }
 
         /// <summary>digivu 2 configuration: mass storage, download control, standard profile, extended options.</summary>
@@ -109,7 +123,7 @@ namespace DigivuStandIn
             try
             {
                 NetworkStream stream = client.GetStream();
-                byte[] greeting = Encoding.ASCII.GetBytes(string.Format("vid_266b&pid_0b00\t{0}\tValnenix\tdigivu2\n", serial));
+                byte[] greeting = Encoding.ASCII.GetBytes(string.Format("vid_266b&pid_{1}\t{0}\tValnenix\t{2}\n", serial, product.Split('\t')[0], product.Split('\t')[1]));
                 stream.Write(greeting, 0, greeting.Length);
                 while (true)
                 {
@@ -126,7 +140,8 @@ namespace DigivuStandIn
                     else
                     {
                         lock (state)
-                            reply = Answer(session, header[1], rest.Take(rest.Length - 1).ToArray());
+                            reply = (card != null ? CardAnswer(header[1], rest.Take(rest.Length - 1).ToArray()) : dongle ? DongleAnswer(header[1]) : null)
+                                ?? Answer(session, header[1], rest.Take(rest.Length - 1).ToArray());
                     }
                     stream.Write(reply, 0, reply.Length);
                 }
@@ -236,6 +251,46 @@ namespace DigivuStandIn
             }
         }
 
+        /// <summary>The digicard reader's card commands; null for the device commands it shares.</summary>
+        private static byte[] CardAnswer(byte instruction, byte[] data)
+        {
+            switch (instruction)
+            {
+                case 0x47: // is a card inserted
+                    return Frame(OK, new byte[] { 1 });
+                case 0x40: // card reset: the answer to reset
+                    card.Reset();
+                    return Frame(OK, card.Atr);
+                case 0x4C: // card command: an APDU and the card's response
+                    return Frame(OK, card.Process(data));
+                case 0x4A: // card request timeout
+                case 0x49: // LED colour
+                    return Frame(OK);
+                default:
+                    return null;
+            }
+        }
+
+        /// <summary>
+        /// The licence dongle's commands: every licence slot reads empty; writing licences and signing the
+        /// serial number are refused, as the dongle holds no licence and no key.
+        /// </summary>
+        private static byte[] DongleAnswer(byte instruction)
+        {
+            switch (instruction)
+            {
+                case 0xFA: // licence page read
+                    return Frame(OK, new byte[256]);
+                case 0xFD: // licence page write
+                case 0xE5: // set signed serial number
+                case 0xE6: // get signed serial number
+                case 0xE7: // upload key
+                    return Failure(instruction, "No licence");
+                default:
+                    return null;
+            }
+        }
+
         private static byte[] DirectoryEntry(byte[] data)
         {
             int index = data[0] << 8 | data[1];
@@ -291,7 +346,7 @@ namespace DigivuStandIn
             return Frame(Error, Concat(new byte[] { instruction, 1 }, Encoding.ASCII.GetBytes(text)));
         }
 
-        private static byte[] Frame(byte instruction, byte[] data = null)
+        public static byte[] Frame(byte instruction, byte[] data = null)
         {
             data = data ?? new byte[0];
             byte[] frame = Concat(new byte[] { 0x55, instruction, (byte)(data.Length >> 8), (byte)data.Length }, data, new byte[1]);
@@ -310,19 +365,19 @@ namespace DigivuStandIn
             return new[] { (byte)(s >> 24), (byte)(s >> 16), (byte)(s >> 8), (byte)s };
         }
 
-        private static byte[] Pad(byte[] bytes, int length)
+        public static byte[] Pad(byte[] bytes, int length)
         {
             byte[] padded = new byte[length];
             Array.Copy(bytes, padded, Math.Min(length, bytes.Length));
             return padded;
         }
 
-        private static byte[] Concat(params byte[][] arrays)
+        public static byte[] Concat(params byte[][] arrays)
         {
             return arrays.SelectMany(a => a).ToArray();
         }
 
-        private static byte[] Read(Stream stream, int count)
+        public static byte[] Read(Stream stream, int count)
         {
             byte[] buffer = new byte[count];
             for (int offset = 0, read; offset < count; offset += read)

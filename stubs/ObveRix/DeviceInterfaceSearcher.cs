@@ -1,5 +1,6 @@
 // Stand-in for ObveRix.Utilities.DeviceInterfaceSearcher: serial interfaces are the links in
-// /dev/serial/by-id named "<enumerator>-<device description>", e.g. BTHENUM-DIGIBLU_1234.
+// /dev/serial/by-id named "<enumerator>-<device description>", e.g. BTHENUM-DIGIBLU_1234, or those of the
+// folder named in the environment variable DIGIDEVICE_SERIAL_FOLDER (links that socat makes, for one).
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -24,7 +25,8 @@ namespace ObveRix.Utilities
 
     public class DeviceInterfaceSearcher
     {
-        public const string Folder = "/dev/serial/by-id";
+        public const string FolderVariable = "DIGIDEVICE_SERIAL_FOLDER";
+        private const string SystemFolder = "/dev/serial/by-id";
         private readonly string enumerator;
 
         /// <param name="description">Class description of the interfaces; every link in the folder is a serial port.</param>
@@ -32,6 +34,11 @@ namespace ObveRix.Utilities
         public DeviceInterfaceSearcher(string description, string enumerator)
         {
             this.enumerator = enumerator;
+        }
+
+        internal static string Folder
+        {
+            get { return Environment.GetEnvironmentVariable(FolderVariable) ?? SystemFolder; }
         }
 
         public DeviceInterfaceCollection Get()

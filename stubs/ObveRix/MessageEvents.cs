@@ -1,7 +1,9 @@
 // Stand-in for ObveRix.Utilities.MessageEvents: instead of a hidden window receiving WM_DEVICECHANGE, a
-// timer watches the loopback HID devices (see Hid) and raises the device arrival and removal messages.
+// timer watches the loopback HID devices (see Hid) and the serial ports (see DeviceInterfaceSearcher) and
+// raises the device arrival and removal messages.
 using System;
 using System.Collections.Generic;
+using System.IO;
 using System.Linq;
 using System.Runtime.InteropServices;
 using System.Threading;
@@ -44,10 +46,16 @@ namespace ObveRix.Utilities
                 watched.Add(message);
                 if (timer == null)
                 {
-                    present = new HashSet<string>(Hid.PresentEndpoints());
+                    present = Present();
                     timer = new Timer(o => Poll(), null, 500, 500);
                 }
             }
+        }
+
+        private static HashSet<string> Present()
+        {
+            string folder = DeviceInterfaceSearcher.Folder;
+            return new HashSet<string>(Hid.PresentEndpoints().Concat(Directory.Exists(folder) ? Directory.GetFileSystemEntries(folder) : new string[0]));
         }
 
         private static void Poll()
@@ -56,7 +64,7 @@ namespace ObveRix.Utilities
                 return;
             try
             {
-                var now = new HashSet<string>(Hid.PresentEndpoints());
+                var now = Present();
                 bool removed = present.Except(now).Any(), added = now.Except(present).Any();
                 present = now;
                 if (removed)

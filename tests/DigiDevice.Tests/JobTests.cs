@@ -168,6 +168,9 @@ namespace DigiDevice.Tests
 			{
 				Usb.Plug(digivu.Port);
 				Usb.Wait(reader.ReadComplete);
+				// The reader tells of the free space after the read is complete.
+				for (int i = 0; i < 50 && reader.LowFreeSpace.Count == 0; i++)
+					System.Threading.Thread.Sleep(100);
 
 				// 39 of 254 blocks free is 15 %.
 				Assert.Equal(new ulong[] { 15 }, reader.LowFreeSpace);
