@@ -108,7 +108,7 @@ Friend Class DownloadForm
         ' is reset only when the user cancels, so the next close attempt asks again.
         If mIsClosing = False Then
             mIsClosing = True
-            If mCheckOkToExit Then ' If user cancels close, make sure to reset flag telling us to check for confirmation
+            If mCheckOkToExit AndAlso Visible Then ' If user cancels close, make sure to reset flag telling us to check for confirmation
 
                 ' Ask user for confirmation before close
                 e.Cancel = Not UploadClientApp.Controller.ConfirmClose(Me)

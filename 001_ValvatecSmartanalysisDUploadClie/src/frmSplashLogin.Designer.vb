@@ -110,7 +110,6 @@ Partial Class frmSplashLogin
         '
         'btnLogin
         '
-        Me.LoginButton.DialogResult = System.Windows.Forms.DialogResult.OK
         resources.ApplyResources(Me.LoginButton, "btnLogin")
         Me.LoginButton.Name = "btnLogin"
         Me.LoginButton.VisualStyle = Janus.Windows.UI.VisualStyle.Office2003

@@ -56,8 +56,7 @@ Public Class frmSplashLogin
             End If
         End Try
 
-        ' LoginButton carries DialogResult.OK, so clicking it would close the form. Resetting to
-        ' None keeps the form open after a failed or rejected attempt.
+        ' The form stays open after a failed or rejected attempt.
         DialogResult = DialogResult.None
     End Sub
 
