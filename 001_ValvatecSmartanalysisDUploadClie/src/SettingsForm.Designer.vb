@@ -15,6 +15,7 @@ Partial Class SettingsForm
 
 	Friend WithEvents uiCommandManager As Janus.Windows.UI.CommandBars.UICommandManager
 	Friend WithEvents TopRebar1 As Janus.Windows.UI.CommandBars.UIRebar
+	Friend WithEvents uiMainMenu As Janus.Windows.UI.CommandBars.UICommandBar
 	Friend WithEvents uiCmdFile As Janus.Windows.UI.CommandBars.UICommand
 	Friend WithEvents uiCmdExit As Janus.Windows.UI.CommandBars.UICommand
 	Friend WithEvents uiCmdHelp As Janus.Windows.UI.CommandBars.UICommand
@@ -152,6 +153,7 @@ Partial Class SettingsForm
 		Me.LeftRebar1 = New Janus.Windows.UI.CommandBars.UIRebar()
 		Me.RightRebar1 = New Janus.Windows.UI.CommandBars.UIRebar()
 		Me.TopRebar1 = New Janus.Windows.UI.CommandBars.UIRebar()
+		Me.uiMainMenu = New Janus.Windows.UI.CommandBars.UICommandBar()
 		Me.uiPanelManager = New Janus.Windows.UI.Dock.UIPanelManager(Me.components)
 		Me.uipContent = New Janus.Windows.UI.Dock.UIPanel()
 		Me.uipContentContainer = New Janus.Windows.UI.Dock.UIPanelInnerContainer()
@@ -652,9 +654,16 @@ Partial Class SettingsForm
 		'
 		'TopRebar1
 		'
+		Me.TopRebar1.CommandBars.AddRange(New Janus.Windows.UI.CommandBars.UICommandBar() {Me.uiMainMenu})
 		Me.TopRebar1.CommandManager = Me.uiCommandManager
+		Me.TopRebar1.Controls.Add(Me.uiMainMenu)
 		resources.ApplyResources(Me.TopRebar1, StringTable.CachedString260())
 		Me.TopRebar1.Name = StringTable.CachedString260()
+		'
+		'uiMainMenu
+		'
+		Me.uiMainMenu.CommandManager = Me.uiCommandManager
+		Me.uiMainMenu.Commands.AddRange(New Janus.Windows.UI.CommandBars.UICommand() {Me.uiCmdFile, Me.uiCmdHelp})
 		'
 		'uiPanelManager
 		'

@@ -469,7 +469,7 @@ Partial Friend Class SettingsForm
 
 #Region " User Controls "
 
-	Private Sub uiMainMenu_CommandClick(ByVal sender As System.Object, ByVal e As Janus.Windows.UI.CommandBars.CommandEventArgs)
+	Private Sub uiMainMenu_CommandClick(ByVal sender As System.Object, ByVal e As Janus.Windows.UI.CommandBars.CommandEventArgs) Handles uiMainMenu.CommandClick
 		Select Case e.Command.Key
 			Case Me.uiCmdExit.Key
 				Me.Close()

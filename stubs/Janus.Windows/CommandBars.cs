@@ -168,15 +168,83 @@ namespace Janus.Windows.UI.CommandBars
         }
     }
 
-    /// <summary>A docking area for command bars; the screens define no bars, so it stays an empty panel.</summary>
+    public class UICommandBarCollection : List<UICommandBar>
+    {
+    }
+
+    /// <summary>A menu bar whose top items are its commands and their sub-commands; a click raises CommandClick.</summary>
+    public class UICommandBar : MenuStrip
+    {
+        public UICommandBar()
+        {
+            Commands = new UICommandCollection();
+        }
+
+        public event CommandEventHandler CommandClick;
+
+        public UICommandManager CommandManager { get; set; }
+
+        public UICommandCollection Commands { get; private set; }
+
+        protected override void OnHandleCreated(EventArgs e)
+        {
+            Items.Clear();
+            foreach (UICommand command in Commands)
+            {
+                ToolStripMenuItem item = NewItem(command);
+                item.DropDownOpening += (sender, args) =>
+                {
+                    // A command hidden in the manager (e.g. at Load) is hidden in the bar too.
+                    foreach (ToolStripItem child in item.DropDownItems)
+                    {
+                        child.Visible = IsVisible((UICommand)child.Tag);
+                    }
+                };
+                foreach (UICommand child in command.Commands)
+                {
+                    item.DropDownItems.Add(NewItem(child));
+                }
+                Items.Add(item);
+            }
+            base.OnHandleCreated(e);
+        }
+
+        private ToolStripMenuItem NewItem(UICommand command)
+        {
+            ToolStripMenuItem item = new ToolStripMenuItem(string.IsNullOrEmpty(command.Text) ? command.Key : command.Text, command.Image) { Tag = command };
+            if (command.Commands.Count == 0)
+            {
+                item.Click += (sender, args) => CommandClick?.Invoke(this, new CommandEventArgs(command));
+            }
+            return item;
+        }
+
+        private bool IsVisible(UICommand command)
+        {
+            UICommand original = CommandManager == null ? null : CommandManager.Commands.Find(c => c.Key == command.Key);
+            return command.Visible != InheritableBoolean.False && (original == null || original.Visible != InheritableBoolean.False);
+        }
+    }
+
+    /// <summary>A docking area for command bars: empty unless the screen puts a bar in it, then docked at the top.</summary>
     public class UIRebar : Panel, ISupportInitialize
     {
         public UIRebar()
         {
             Size = Size.Empty;
+            CommandBars = new UICommandBarCollection();
         }
 
         public UICommandManager CommandManager { get; set; }
+
+        public UICommandBarCollection CommandBars { get; private set; }
+
+        protected override void OnControlAdded(ControlEventArgs e)
+        {
+            Dock = DockStyle.Top;
+            Height = e.Control.Height;
+            base.OnControlAdded(e);
+        }
 
         public void BeginInit()
         {
