@@ -86,7 +86,7 @@ Friend Class UploadClientApp : Implements IDisposable
 
         If My.Settings.useTracing Then
             ' Trace
-            TraceListener = New System.Diagnostics.TextWriterTraceListener(New System.IO.FileStream(String.Format("{0}{1}", System.AppDomain.CurrentDomain.BaseDirectory, StringTable.CachedString475()), FileMode.OpenOrCreate))
+            TraceListener = New System.Diagnostics.TextWriterTraceListener(New System.IO.FileStream(String.Format("{0}{1}", System.AppDomain.CurrentDomain.BaseDirectory, StringTable.CachedString475()), FileMode.Append))
             Trace.Listeners.Add(TraceListener)
             ' Each entry is flushed at once, so the log survives a crash.
             Trace.AutoFlush = True
