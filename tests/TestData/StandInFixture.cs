@@ -27,7 +27,9 @@ namespace TestData
             Directory.CreateDirectory(RecordsFolder);
 
             string configFile = AppDomain.CurrentDomain.SetupInformation.ConfigurationFile;
-            File.WriteAllText(configFile, Regex.Replace(File.ReadAllText(configFile), @"http://127\.0\.0\.1:\d+", BaseUrl.TrimEnd('/')));
+            string config = Regex.Replace(File.ReadAllText(configFile), @"http://127\.0\.0\.1:\d+", BaseUrl.TrimEnd('/'));
+            // The upload queue database gets a file of its own, so that no other test run dispatches its requests.
+            File.WriteAllText(configFile, Regex.Replace(config, @"Data Source=[^;]*", "Data Source=" + Path.Combine(RecordsFolder, "queue.db")));
             // Mono's ConfigurationManager.RefreshSection reloads nothing; dropping its cached Configuration does.
             object configSystem = typeof(ConfigurationManager).GetField("configSystem", BindingFlags.NonPublic | BindingFlags.Static).GetValue(null);
             configSystem.GetType().GetField("cfg", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(configSystem, null);
