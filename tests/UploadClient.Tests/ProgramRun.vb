@@ -15,7 +15,6 @@ Friend Module ProgramRun
     Private ReadOnly UiThread As Thread = StartUiThread()
 
     Private Function StartUiThread() As Thread
-        Net.ServicePointManager.MaxServicePointIdleTime = 0
         Dim thread As New Thread(Sub()
                                      For Each body As Action In Runs.GetConsumingEnumerable()
                                          body()
@@ -40,7 +39,6 @@ Friend Module ProgramRun
                      Dim timer As New System.Windows.Forms.Timer With {.Interval = 200}
                      AddHandler timer.Tick, Sub()
                                                 Dim window As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible)
-                                                IO.File.AppendAllText("/tmp/sm8/tick.log", Date.Now.ToString("HH:mm:ss.fff ") & String.Join(",", Application.OpenForms.Cast(Of Form).Select(Function(f) f.GetType().Name & f.Visible)) & vbLf)
                                                 If window Is Nothing Then Return
                                                 If MessageText(window) IsNot Nothing Then messages.Add(MessageText(window))
                                                 ' Mono holds a timer back while its Tick runs, so a dialog that the driver opens

@@ -104,8 +104,6 @@ Public Class StartTests
         Dim login As frmSplashLogin = DirectCast(window, frmSplashLogin)
         login.UsernameBox.Text = user
         login.PasswordBox.Text = password
-        IO.File.AppendAllText("/tmp/sm8/tick.log", Date.Now.ToString("HH:mm:ss.fff ") & "click " & user & vbLf)
         login.LoginButton.PerformClick()
-        IO.File.AppendAllText("/tmp/sm8/tick.log", Date.Now.ToString("HH:mm:ss.fff ") & "clicked " & user & vbLf)
     End Sub
 End Class
