@@ -263,7 +263,7 @@ Public Class SelectShiftsControl
 
     Private Function _NumberofSelectedDays() As Integer
 
-        Return (From shift In TachoRecordsGrid.GetRows() Where shift.CheckState = RowCheckState.Unchecked).Count()
+        Return (From shift In TachoRecordsGrid.GetRows() Where shift.CheckState = RowCheckState.Checked).Count()
 
     End Function
 

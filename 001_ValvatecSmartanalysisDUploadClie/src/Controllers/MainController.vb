@@ -280,7 +280,6 @@ Namespace Global.Controllers
                     If Me.ShowGetDriverCardDataFormDialog() <> DialogResult.OK Then
                         Exit Sub
                     End If
-                    QueueSmartcardUpload()
                     Exit Sub
                 ElseIf dr = DialogResult.Cancel Then
                     Exit Sub
@@ -342,7 +341,7 @@ Namespace Global.Controllers
             End If
 
             ' In mandatory or agency mode the shift dialog is always shown. The mandate comes from
-            ' the analysis result, and a new driver forces it on.
+            ' the service's select-shifts result, and a new driver forces it on.
             If GetMandatorySelectShifts() OrElse GetAgencyDriverMode() Then
                 'Start analysis in the background while the UI shows
                 Try
@@ -350,10 +349,10 @@ Namespace Global.Controllers
                     DoDriverCardAnalysis()
 
                     'get what options if any to allow the user to select
-                    If Me.staticDriverDC1 IsNot Nothing Then
-                        Me.mandateSelectShifts = Me.staticDriverDC1.MandateSelectShifts
-                    ElseIf Me.staticDriverDC2 IsNot Nothing Then
+                    If Me.staticDriverDC2 IsNot Nothing Then
                         Me.mandateSelectShifts = Me.staticDriverDC2.MandateSelectShifts
+                    ElseIf Me.staticDriverDC1 IsNot Nothing Then
+                        Me.mandateSelectShifts = Me.staticDriverDC1.MandateSelectShifts
                     End If
 
                     If Me.isNewDriver Then
@@ -368,7 +367,6 @@ Namespace Global.Controllers
                 downloadForm.OnShowDefaultCursor()
                 'Now show the UI
                 If Me.ShowGetDriverCardDataFormDialog() = DialogResult.OK Then
-                    QueueSmartcardUpload()
                     Exit Sub
                 End If
 
@@ -402,7 +400,6 @@ Namespace Global.Controllers
                 MessageBox.Show(msg, UploadClientApp.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 If Me.ShowGetDriverCardDataFormDialog() = DialogResult.OK Then
                     UploadClientApp.WriteTrace("Downloader.MoveTachoCardToCorrectFlow() : isnewdriver after dialog asking for shift selection")
-                    QueueSmartcardUpload()
                     Exit Sub
                 End If
             Else
