@@ -83,7 +83,7 @@ Public Class DriverCardJobTests
                                                                    Dim grid As Janus.Windows.GridEX.GridEX = dialog._uiSelectShiftsControl.TachoRecordsGrid
                                                                    If label Is Nothing Then
                                                                        For row As Integer = 0 To grid.RowCount - 1
-                                                                           grid.Rows(row).Cells("__RowCheck").Value = row < 2
+                                                                           grid.Rows(row).Cells("__RowCheck").Value = row < 3
                                                                        Next
                                                                        Dim journeyColumn As DataGridViewComboBoxColumn = CType(grid.Columns(TachoRecord.GetJourneyTypeProperty.Name), DataGridViewComboBoxColumn)
                                                                        grid.Rows(1).Cells(journeyColumn.Index).Value = journeyColumn.Items(1)
@@ -92,13 +92,13 @@ Public Class DriverCardJobTests
                                                                        dialog._uiDownloadNowButton.PerformClick()
                                                                    End If
                                                                End Sub, messages)
-        Assert.Equal(String.Format(LibraryResources.LBL_NUMBER_OF_SELECTED_SHIFTS, 2), label)
+        Assert.Equal(String.Format(LibraryResources.LBL_NUMBER_OF_SELECTED_SHIFTS, 3), label)
         Assert.Equal("1", journeyType)
         ' Depot 11 knows none of the card's vehicles.
         Assert.Contains(LibraryResources.MSG_WARNING_UNKOWN_VEHICLES_SELECTED, messages)
         Dim upload As String = uploads.Single()
         Assert.Contains("DepotId: 11", upload)
-        Assert.Contains("TachoRecordInfos: 2", upload)
+        Assert.Contains("TachoRecordInfos: 3", upload)
     End Sub
 
     ''' <summary>
