@@ -157,7 +157,8 @@ Public Class DriverCardJobTests
             ' The card reader is one object for the whole process: the ended run's controller lets go of it.
             GetType(Global.Controllers.MainController).GetProperty("mSmartcardReader", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(UploadClientApp.Controller, Nothing)
         End Try
-        Return uploads.Select(Function(f) File.ReadAllText(f)).ToList()
+        ' Other programs on this machine may put their cards in the shared reader too: only this card's uploads count.
+        Return uploads.Select(Function(f) File.ReadAllText(f)).Where(Function(text) text.Contains("Driver: " & TachoFileBuilder.IssuingMemberState & "/" & card.Number.Substring(0, TachoFileBuilder.DriverIdentification.Length) & vbLf)).ToList()
     End Function
 
     Private Shared ReadOnly ReadErrors As String() = {LibraryResources.PROMPT_SMARTCARD_READ_ERROR, LibraryResources.PROMPT_SMARTCARD_NOT_RECOGNISED, LibraryResources.PROMPT_CARD_REMOVED_PREMATURELY, LibraryResources.PROMPT_SMARTCARD_NOT_FOUND}
@@ -199,8 +200,7 @@ Public Class DriverCardJobTests
 
         Public Sub Insert()
             InsertedAt = DateTime.Now
-            Dim root As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", ".."))
-            Emulator = Process.Start(New ProcessStartInfo("mono", """" & IO.Path.Combine(root, "stubs", "CardEmulator", "bin", "Debug", "net48", "CardEmulator.exe") & """ """ & Path & """") With {.UseShellExecute = False})
+            Emulator = Process.Start(New ProcessStartInfo("mono", """" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CardEmulator.exe") & """ """ & Path & """") With {.UseShellExecute = False})
         End Sub
 
         Public Sub Remove()
