@@ -7,6 +7,7 @@ Imports Valvatec.Smartanalysis.Dtco.BusinessObjects.ReadOnly
 Imports Valvatec.TestData
 Imports Xunit
 Imports LibraryResources = Valvatec.SmartanalysisD.UploadClient.Library.Properties.Resources
+Imports ProgramSettings = Valvatec.SmartanalysisD.UploadClient.My.MySettings
 
 ''' <summary>
 ''' A driver card in the stand-in card reader (the card emulator on pcscd's virtual reader), read by
@@ -101,6 +102,51 @@ Public Class DriverCardJobTests
         Assert.Contains("TachoRecordInfos: 3", upload)
     End Sub
 
+    <Fact>
+    Public Sub CardWithoutTachographApplicationShowsAReadErrorAndUploadsNothing()
+        Dim card As New CardInReader()
+        ' Only the chip files stay on the card: its tachograph application cannot be read.
+        Dim image As Byte() = File.ReadAllBytes(card.Path)
+        Dim chipFiles As New List(Of Byte)
+        Dim position As Integer = 0
+        Do While position + 5 <= image.Length
+            Dim length As Integer = (image(position + 3) << 8) Or image(position + 4)
+            If image(position) = 0 AndAlso (image(position + 1) = 2 OrElse image(position + 1) = 5) Then chipFiles.AddRange(image.Skip(position).Take(5 + length))
+            position += 5 + length
+        Loop
+        File.WriteAllBytes(card.Path, chipFiles.ToArray())
+        Dim before As Integer = Directory.GetFiles(StandIn.RecordsFolder, "upload-*.txt").Length
+        Dim heading As String = Nothing
+        Try
+            ProgramRun.Run(Sub(window)
+                               If TypeOf window Is frmSplashLogin Then
+                                   Dim login As frmSplashLogin = DirectCast(window, frmSplashLogin)
+                                   UseCardReaderOnly()
+                                   login.UsernameBox.Text = "operator"
+                                   login.PasswordBox.Text = "secret"
+                                   login.LoginButton.PerformClick()
+                               ElseIf TypeOf window Is ChooseLocationDialog Then
+                                   DirectCast(window, ChooseLocationDialog).OkButton.PerformClick()
+                               ElseIf TypeOf window Is MessagesForm Then
+                                   window.Close()
+                               ElseIf ProgramRun.MessageText(window) IsNot Nothing Then
+                                   window.DialogResult = DialogResult.Yes
+                               ElseIf TypeOf window Is DownloadForm Then
+                                   If card.Emulator Is Nothing Then card.Insert()
+                                   If ReadErrors.Contains(DirectCast(window, DownloadForm)._uiCardDownloadHeaderGroup.ValuesPrimary.Heading) Then
+                                       heading = DirectCast(window, DownloadForm)._uiCardDownloadHeaderGroup.ValuesPrimary.Heading
+                                       window.Close()
+                                   End If
+                               End If
+                           End Sub)
+        Finally
+            card.Remove()
+            GetType(Global.Controllers.MainController).GetProperty("mSmartcardReader", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(UploadClientApp.Controller, Nothing)
+        End Try
+        Assert.Equal(LibraryResources.PROMPT_SMARTCARD_READ_ERROR, heading)
+        Assert.Equal(before, Directory.GetFiles(StandIn.RecordsFolder, "upload-*.txt").Length)
+    End Sub
+
     ''' <summary>
     ''' Runs the program with the driver card: logs in at the depot, inserts the card once the main
     ''' window stands alone, hands the driver-card dialog to the test, answers message boxes (Yes/OK),
@@ -114,6 +160,7 @@ Public Class DriverCardJobTests
             messages = ProgramRun.Run(Sub(window)
                                           If TypeOf window Is frmSplashLogin Then
                                               Dim login As frmSplashLogin = DirectCast(window, frmSplashLogin)
+                                              UseCardReaderOnly()
                                               login.UsernameBox.Text = "operator"
                                               login.PasswordBox.Text = "secret"
                                               login.LoginButton.PerformClick()
@@ -160,6 +207,15 @@ Public Class DriverCardJobTests
         ' Other programs on this machine may put their cards in the shared reader too: only this card's uploads count.
         Return uploads.Select(Function(f) File.ReadAllText(f)).Where(Function(text) text.Contains("Driver: " & TachoFileBuilder.IssuingMemberState & "/" & card.Number.Substring(0, TachoFileBuilder.DriverIdentification.Length) & vbLf)).ToList()
     End Function
+
+    ''' <summary>
+    ''' Before the login applies the settings: no vehicle-unit readers (other programs' removable-drive
+    ''' stand-ins may be mounted here), and no depot yet, so the depot chooser asks for one.
+    ''' </summary>
+    Private Shared Sub UseCardReaderOnly()
+        ProgramSettings.Default.doVUDownloads = False
+        ProgramSettings.Default.selectedLocationId = -1
+    End Sub
 
     Private Shared ReadOnly ReadErrors As String() = {LibraryResources.PROMPT_SMARTCARD_READ_ERROR, LibraryResources.PROMPT_SMARTCARD_NOT_RECOGNISED, LibraryResources.PROMPT_CARD_REMOVED_PREMATURELY, LibraryResources.PROMPT_SMARTCARD_NOT_FOUND}
 
