@@ -78,6 +78,8 @@ namespace DigiDevice.Tests
 					finally
 					{
 						DeviceManager.DirectDownloaders.RemoveConnection(downloader.ConnectionPath);
+						// Its finaliser waits for workers whose completion the ending test host never delivers.
+						GC.SuppressFinalize(DeviceManager.DirectDownloaders);
 					}
 				}
 			}
