@@ -79,6 +79,8 @@ Friend Class UploadClientApp : Implements IDisposable
     <STAThread>
     Shared Sub Main()
         Application.EnableVisualStyles()
+        ' The service calls wait on this thread: Mono's web requests must not hand their replies back to it.
+        WindowsFormsSynchronizationContext.AutoInstall = False
 
         If PrevInstance() Then
             Exit Sub

@@ -34,6 +34,12 @@ Friend Module ProgramRun
         Dim failure As Exception = Nothing
         Dim ended As New ManualResetEventSlim()
         ProgramSettings.Default.Reset()
+        ' Mono's Reset keeps the user settings that the last run saved: each takes its default.
+        For Each setting As Configuration.SettingsProperty In ProgramSettings.Default.Properties
+            If setting.Attributes.ContainsKey(GetType(Configuration.UserScopedSettingAttribute)) Then
+                ProgramSettings.Default(setting.Name) = If(setting.DefaultValue Is Nothing, Nothing, ComponentModel.TypeDescriptor.GetConverter(setting.PropertyType).ConvertFromInvariantString(CStr(setting.DefaultValue)))
+            End If
+        Next
         ProgramSettings.Default("demo") = demo
         Runs.Add(Sub()
                      Dim timer As New System.Windows.Forms.Timer With {.Interval = 200}
