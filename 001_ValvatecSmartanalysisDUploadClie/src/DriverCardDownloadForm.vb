@@ -181,7 +181,7 @@ Partial Class DriverCardDownloadForm
           .DepotId = Me._selectedShiftsDriverCardDownloadInfo.DownloadDepotId, _
           .DigitalFileContents = Me._selectedShiftsDriverCardDownloadInfo.DriverCardMasterFile.Contents, _
           .OriginalFilename = Me._selectedShiftsDriverCardDownloadInfo.OriginalFilename, _
-          .SourceDeviceType = 1, _
+          .SourceDeviceType = DigitalSmartManagerWcf.SourceDeviceType.Reader, _
           .UserId = mController.EnsureServicesManager().LoggedOnUserId, _
           .IsAgencyDriver = Me._uiSelectShiftsControl.DriverCardInfo.IsAgencyDriver _
         }
@@ -194,7 +194,7 @@ Partial Class DriverCardDownloadForm
           .DepotId = Me._selectedShiftsDriverCardDownloadInfo.DownloadDepotId, _
           .DigitalFileContents = Me._selectedShiftsDriverCardDownloadInfo.DriverCardMasterFile.Contents, _
           .OriginalFilename = Me._selectedShiftsDriverCardDownloadInfo.OriginalFilename, _
-          .SourceDeviceType = 1, _
+          .SourceDeviceType = DigitalSmartManagerWcf.SourceDeviceType.Reader, _
           .UserId = mController.EnsureServicesManager().LoggedOnUserId, _
           .IsAgencyDriver = Me._uiSelectShiftsControl.DriverCardInfo.IsAgencyDriver _
         }
@@ -205,7 +205,7 @@ Partial Class DriverCardDownloadForm
           .DepotId = Me._selectedShiftsDriverCardDownloadInfo.DownloadDepotId, _
           .DigitalFileContents = Me._selectedShiftsDriverCardDownloadInfo.DriverCardMasterFile.Contents, _
           .OriginalFilename = Me._selectedShiftsDriverCardDownloadInfo.OriginalFilename, _
-          .SourceDeviceType = 1, _
+          .SourceDeviceType = DigitalSmartManagerWcf.SourceDeviceType.Reader, _
           .TachoRecordInfos = Utilities.GetTachoRecordInfoArray(Me._uiSelectShiftsControl.GetSelectedRecords()), _
           .UserId = mController.EnsureServicesManager().LoggedOnUserId, _
           .IsAgencyDriver = Me._uiSelectShiftsControl.DriverCardInfo.IsAgencyDriver, _

@@ -95,8 +95,10 @@ namespace Valvatec.DigitalTachograph.Entities
 			FileReadComplete?.Invoke(this, e);
 		}
 
+		/// <summary>A disposed device is no longer started.</summary>
 		public virtual void Dispose()
 		{
+			mStarted = false;
 		}
 	}
 }

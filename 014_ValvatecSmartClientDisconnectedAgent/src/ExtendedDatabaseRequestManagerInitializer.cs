@@ -19,7 +19,9 @@ namespace Valvatec.SmartClient.DisconnectedAgent
 		/// </summary>
 		public static ExtendedRequestManager Initialize(string databaseName, IProxyAttributes proxyAttributes)
 		{
-			string connectionString = ConfigurationManager.ConnectionStrings[ConnectionStringName].ConnectionString;
+			// Read from the config file as saved: the program writes its database folder into it at
+			// start, and Mono's ConfigurationManager.ConnectionStrings keeps the value it first read.
+			string connectionString = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None).ConnectionStrings.ConnectionStrings[ConnectionStringName].ConnectionString;
 			if (_connectionMonitor == null)
 			{
 				_connectionMonitor = ConnectionMonitorFactory.CreateFromConfiguration();

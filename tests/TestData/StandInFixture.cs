@@ -30,10 +30,16 @@ namespace TestData
             string config = Regex.Replace(File.ReadAllText(configFile), @"http://127\.0\.0\.1:\d+", BaseUrl.TrimEnd('/'));
             // The upload queue database gets a file of its own, so that no other test run dispatches its requests.
             File.WriteAllText(configFile, Regex.Replace(config, @"Data Source=[^;]*", "Data Source=" + Path.Combine(RecordsFolder, "queue.db")));
+            ReloadConfiguration();
+            Start();
+        }
+
+        /// <summary>Makes ConfigurationManager read the config file again, as a new process would.</summary>
+        public static void ReloadConfiguration()
+        {
             // Mono's ConfigurationManager.RefreshSection reloads nothing; dropping its cached Configuration does.
             object configSystem = typeof(ConfigurationManager).GetField("configSystem", BindingFlags.NonPublic | BindingFlags.Static).GetValue(null);
             configSystem.GetType().GetField("cfg", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(configSystem, null);
-            Start();
         }
 
         public int Port { get; private set; }

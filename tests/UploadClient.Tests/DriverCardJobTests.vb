@@ -43,6 +43,17 @@ Public Class DriverCardJobTests
     End Sub
 
     <Fact>
+    Public Sub CardInTheReaderAtTheFirstStartIsUploadedForTheDepotThenChosen()
+        Dim card As New CardInReader()
+        ' The card is in the reader before the program starts, and no depot is saved yet.
+        card.Insert()
+        Dim uploads As List(Of String) = RunWithCard(card, 11, Sub(dialog)
+                                                                   dialog._uiDownloadNowButton.PerformClick()
+                                                               End Sub, Nothing)
+        Assert.Contains("DepotId: 11", uploads.Single())
+    End Sub
+
+    <Fact>
     Public Sub PreShiftCheckShowsTheAnalysisAndTheShiftReportThenMandatedShiftSelection()
         Dim card As New CardInReader() With {.PreShiftCheck = True}
         Dim report As String = Nothing
@@ -83,13 +94,20 @@ Public Class DriverCardJobTests
         Dim uploads As List(Of String) = RunWithCard(card, 11, Sub(dialog)
                                                                    Dim grid As Janus.Windows.GridEX.GridEX = dialog._uiSelectShiftsControl.TachoRecordsGrid
                                                                    If label Is Nothing Then
+                                                                       ' No cell is in edit while two shifts are ticked as data; the third is ticked with the
+                                                                       ' mouse (left button down and up, as the window gets them), and the count follows at once.
+                                                                       grid.CurrentCell = Nothing
                                                                        For row As Integer = 0 To grid.RowCount - 1
-                                                                           grid.Rows(row).Cells("__RowCheck").Value = row < 3
+                                                                           grid.Rows(row).Cells("__RowCheck").Value = row < 2
                                                                        Next
+                                                                       Dim bounds As Rectangle = grid.GetCellDisplayRectangle(grid.Columns("__RowCheck").Index, 2, False)
+                                                                       For Each mouseMessage As Integer In {&H201, &H202}
+                                                                           GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, {Message.Create(grid.Handle, mouseMessage, New IntPtr(If(mouseMessage = &H201, 1, 0)), New IntPtr(((bounds.Y + bounds.Height \ 2) << 16) Or (bounds.X + bounds.Width \ 2)))})
+                                                                       Next
+                                                                       label = CType(GetType(SelectShiftsControl).GetProperty("uiHeaderGroup3", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog._uiSelectShiftsControl), ComponentFactory.Krypton.Toolkit.KryptonHeaderGroup).ValuesPrimary.Description
                                                                        Dim journeyColumn As DataGridViewComboBoxColumn = CType(grid.Columns(TachoRecord.GetJourneyTypeProperty.Name), DataGridViewComboBoxColumn)
                                                                        grid.Rows(1).Cells(journeyColumn.Index).Value = journeyColumn.Items(1)
                                                                        journeyType = CType(grid.GetRows()(1).DataRow, TachoRecord).JourneyType
-                                                                       label = CType(GetType(SelectShiftsControl).GetProperty("uiHeaderGroup3", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog._uiSelectShiftsControl), ComponentFactory.Krypton.Toolkit.KryptonHeaderGroup).ValuesPrimary.Description
                                                                        dialog._uiDownloadNowButton.PerformClick()
                                                                    End If
                                                                End Sub, messages)
@@ -141,7 +159,6 @@ Public Class DriverCardJobTests
                            End Sub)
         Finally
             card.Remove()
-            GetType(Global.Controllers.MainController).GetProperty("mSmartcardReader", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(UploadClientApp.Controller, Nothing)
         End Try
         Assert.Equal(LibraryResources.PROMPT_SMARTCARD_READ_ERROR, heading)
         Assert.Equal(before, Directory.GetFiles(StandIn.RecordsFolder, "upload-*.txt").Length)
@@ -165,6 +182,8 @@ Public Class DriverCardJobTests
                                               login.PasswordBox.Text = "secret"
                                               login.LoginButton.PerformClick()
                                           ElseIf TypeOf window Is ChooseLocationDialog Then
+                                              ' A card already in the reader has the time of a user's choice to be read.
+                                              If card.Emulator IsNot Nothing AndAlso DateTime.Now - card.InsertedAt < TimeSpan.FromSeconds(10) Then Return
                                               Dim dialog As ChooseLocationDialog = DirectCast(window, ChooseLocationDialog)
                                               dialog.LocationComboBox.SelectedIndex = If(depotId = 10, 0, 1)
                                               dialog.OkButton.PerformClick()
@@ -201,8 +220,6 @@ Public Class DriverCardJobTests
                                       End Sub)
         Finally
             card.Remove()
-            ' The card reader is one object for the whole process: the ended run's controller lets go of it.
-            GetType(Global.Controllers.MainController).GetProperty("mSmartcardReader", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(UploadClientApp.Controller, Nothing)
         End Try
         ' Other programs on this machine may put their cards in the shared reader too: only this card's uploads count.
         Return uploads.Select(Function(f) File.ReadAllText(f)).Where(Function(text) text.Contains("Driver: " & TachoFileBuilder.IssuingMemberState & "/" & card.Number.Substring(0, TachoFileBuilder.DriverIdentification.Length) & vbLf)).ToList()

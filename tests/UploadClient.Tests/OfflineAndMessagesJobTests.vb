@@ -1,5 +1,6 @@
 Imports System.IO
 Imports System.Reflection
+Imports System.Text.RegularExpressions
 Imports TestData
 Imports Valvatec.SmartanalysisD.UploadClient
 Imports Valvatec.SmartanalysisD.UploadClient.Library.DigitalSmartManagerWcf
@@ -44,14 +45,7 @@ Public Class OfflineAndMessagesJobTests
                                           ElseIf TypeOf window Is DownloadForm Then
                                               Dim form As DownloadForm = DirectCast(window, DownloadForm)
                                               Dim online As Boolean = form.uiStbStatus.Panels(0).Text = LibraryResources.WORD_ONLINE
-                                              If stepNumber = 0 Then
-                                                  stepNumber = 1
-                                                  StandIn.Stop()
-                                              ElseIf stepNumber = 1 AndAlso form.uiStbStatus.Panels(0).Text = LibraryResources.WORD_OFFLINE Then
-                                                  stepNumber = 2
-                                                  form.uiBtnOpenFile.PerformClick()
-                                              ElseIf stepNumber = 2 AndAlso form.uiStbStatus.Panels(1).Text = QueueText(1) Then
-                                                  stepNumber = 3
+                                              If QueueWhileOffline(form, stepNumber) Then
                                                   queuedStatus = form.uiStbStatus.Panels(0).Text
                                                   form.Close()
                                               ElseIf stepNumber = 4 Then
@@ -77,6 +71,50 @@ Public Class OfflineAndMessagesJobTests
         Dim upload As String = Directory.GetFiles(StandIn.RecordsFolder, "upload-*.txt").Select(Function(f) File.ReadAllText(f)).Single(Function(t) t.Contains(Path.GetFileName(vuFile)))
         Assert.Contains("Operation: QueueVuUpload", upload)
         Assert.Contains("DepotId: 10", upload)
+    End Sub
+
+    <Fact>
+    Public Sub FirstRunOfAFreshInstallQueuesInTheDatabaseThatLaterRunsOpen()
+        Dim vuFile As String = Path.Combine(Path.GetTempPath(), "firstrun-" & Guid.NewGuid().ToString("N") & ".ddd")
+        File.WriteAllBytes(vuFile, TachoFileBuilder.VuDownload(False))
+        Dim configFile As String = AppDomain.CurrentDomain.SetupInformation.ConfigurationFile
+        Dim fixtureConfig As String = File.ReadAllText(configFile)
+        Dim database As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "UploadClient.Tests", "FirstRun.db")
+        Dim savedConfig As String
+        Dim queued As Integer
+        If File.Exists(database) Then File.Delete(database)
+        If Directory.Exists("{APPDATAROAMING}") Then Directory.Delete("{APPDATAROAMING}", True)
+        ' The exe config as the build writes it, read by this run as by a new process.
+        File.WriteAllText(configFile, Regex.Replace(fixtureConfig, "Data Source=[^;]*", "Data Source={APPDATAROAMING}/UploadClient.Tests/FirstRun.db"))
+        StandInFixture.ReloadConfiguration()
+        Dim stepNumber As Integer = 0
+        Try
+            ProgramRun.Run(Sub(window)
+                               If GoToMainWindow(window) Then Return
+                               If TypeOf window Is MessagesForm Then
+                                   window.Close()
+                               ElseIf window.Text = LibraryResources.TITLE_OPEN_DRIVER_CARD_DIALOG Then
+                                   AllControls(window).OfType(Of ComboBox)().Single(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = vuFile
+                                   DirectCast(window.AcceptButton, Button).PerformClick()
+                               ElseIf ProgramRun.MessageText(window) IsNot Nothing Then
+                                   window.DialogResult = DialogResult.Yes
+                               ElseIf TypeOf window Is DownloadForm Then
+                                   If QueueWhileOffline(DirectCast(window, DownloadForm), stepNumber) Then window.Close()
+                               End If
+                           End Sub)
+        Finally
+            savedConfig = File.ReadAllText(configFile)
+            ' Counted while the service is away: the ended run's dispatcher sends the upload once it is back.
+            queued = If(File.Exists(database), New Valvatec.SmartClient.DisconnectedAgent.ExtendedDatabaseRequestQueue("Data Source=" & database, "QueueDatabase").GetCount(), 0)
+            File.WriteAllText(configFile, fixtureConfig)
+            StandInFixture.ReloadConfiguration()
+            If stepNumber >= 1 Then StandIn.Start()
+            File.Delete(vuFile)
+        End Try
+        ' The next start reads the saved folder, and finds the upload queued there.
+        Assert.Contains("Data Source=" & database & ";", savedConfig)
+        Assert.Equal(1, queued)
+        Assert.False(Directory.Exists("{APPDATAROAMING}"))
     End Sub
 
     <Fact>
@@ -153,6 +191,24 @@ Public Class OfflineAndMessagesJobTests
             Return False
         End If
         Return True
+    End Function
+
+    ''' <summary>
+    ''' Steps 0 to 3 on the main window: takes the service away, opens the file once off line, and
+    ''' returns True when the queue holds it.
+    ''' </summary>
+    Private Function QueueWhileOffline(form As DownloadForm, ByRef stepNumber As Integer) As Boolean
+        If stepNumber = 0 Then
+            stepNumber = 1
+            StandIn.Stop()
+        ElseIf stepNumber = 1 AndAlso form.uiStbStatus.Panels(0).Text = LibraryResources.WORD_OFFLINE Then
+            stepNumber = 2
+            form.uiBtnOpenFile.PerformClick()
+        ElseIf stepNumber = 2 AndAlso form.uiStbStatus.Panels(1).Text = QueueText(1) Then
+            stepNumber = 3
+            Return True
+        End If
+        Return False
     End Function
 
     Private Shared Function QueueText(length As Integer) As String

@@ -71,6 +71,8 @@ Friend Module ProgramRun
                      Catch ex As Exception
                          failure = If(failure, ex)
                      End Try
+                     ' The card reader is one object for the whole process: the ended run's controller lets go of it, as its process would.
+                     If UploadClientApp.Controller IsNot Nothing Then GetType(Global.Controllers.MainController).GetProperty("mSmartcardReader", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(UploadClientApp.Controller, Nothing)
                      timer.Dispose()
                      ended.Set()
                  End Sub)

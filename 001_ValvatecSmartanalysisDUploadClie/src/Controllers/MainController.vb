@@ -416,8 +416,11 @@ Namespace Global.Controllers
         ''' Enabling starts the card reader and disabling stops it. The event is raised either way.
         ''' </summary>
         Private Sub StartCardReader()
-            If Me.driverCardDownloadsEnabled Then
-                Me.mSmartcardReader.StartSourceDevice()
+            ' Like the VU readers, the card reader waits for a location; ChooseLocation starts it.
+            If Me.driverCardDownloadsEnabled AndAlso EnsureServicesManager().CurrentLocationId <> -1 Then
+                If Not Me.mSmartcardReader.Started Then
+                    Me.mSmartcardReader.StartSourceDevice()
+                End If
             Else
                 Me.mSmartcardReader.StopSourceDevice()
             End If
@@ -957,8 +960,8 @@ SetChooseLocation:
 
 #Region "SHOW SCREENS (e.g. choose location, driver options, settings, etc.)"
         ''' <summary>
-        ''' On OK the location changes, listeners are told, and the VU readers are started or
-        ''' stopped for the new location. Cancel changes nothing.
+        ''' On OK the location changes, listeners are told, and the card and VU readers are started
+        ''' or stopped for the new location. Cancel changes nothing.
         ''' </summary>
         Public Function ChooseLocation(ByVal parentForm As Form) As Boolean
             Dim dlg As New ChooseLocationDialog
@@ -970,6 +973,7 @@ SetChooseLocation:
                 EnsureServicesManager().OnLocationChanged()
 
                 StartVUReaders()
+                StartCardReader()
 
                 Return True
             Else
