@@ -489,6 +489,10 @@ namespace Valvatec.SmartanalysisD.UploadClient.GarnoVan
 							{
 								newreadlength = (byte)(newreadlength - (offsetnew <= 0 ? 1 : offsetnew));
 							}
+							else
+							{
+								break;
+							}
 
 							// The probed length is clamped so it never exceeds the 255-byte chunk
 							// size.
