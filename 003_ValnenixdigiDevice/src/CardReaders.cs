@@ -206,9 +206,9 @@ namespace Valnenix.digiDevice
         }
 
         /// <summary>
-        /// Opens a connection of the given kind and checks that it answers. A protocol mismatch is
-        /// retried every 100 ms with no limit. One DigiDeviceException gets a second attempt, and a
-        /// second one returns null. Any other exception returns null, including the one thrown when
+        /// Opens a connection of the given kind and checks that it answers. A protocol mismatch or
+        /// a DigiDeviceException gets one more attempt (after 100 ms for a mismatch), and a further
+        /// failure returns null. Any other exception returns null, including the one thrown when
         /// a type not handled below leaves connection null.
         /// </summary>
         private CardReader AddCardReader(CardReaderType cardReaderType, string connectionPath)
@@ -243,7 +243,11 @@ namespace Valnenix.digiDevice
                 }
                 catch (ProtocolMismatchException)
                 {
-                    // This loop ends only on success or on an exception other than a mismatch.
+                    // The first failure earns one more attempt after a short pause. A further
+                    // failure gives up with null.
+                    if (notRead) notRead = false;
+                    else return null;
+
                     Thread.Sleep(100);
                     continue;
                 }
