@@ -1259,6 +1259,7 @@ namespace Valnenix.digiDevice
 				{
 					ConfigWrite((byte)(67 + i), new byte[96]);
 				}
+				mobileNetworks = null;
 			}
 		}
 
