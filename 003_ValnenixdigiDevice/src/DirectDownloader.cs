@@ -496,8 +496,9 @@ namespace Valnenix.digiDevice
             {
                 return false;
             }
-            // Stopping must never be overwritten, or Close would wait forever.
-            if (state == States.Stopping) { return true; }
+            // A state set meanwhile is kept: a download command would be lost, and over Stopping
+            // Close would wait forever.
+            if (state != States.GetStaticKLine) { StaticKLineInfo = info; return true; }
             // PollComplete opens a 500 ms window in which a download command can take over before
             // polling starts.
             state = States.PollComplete;     // Suppress polling until the next poll call
@@ -581,12 +582,12 @@ namespace Valnenix.digiDevice
                     // This is a DSv1 format implementation - it provides accurate "to date" times by adding the
                     // "days left" to the current vehicle date
                     data = await connection.ExecuteVUCommand(VehicleUnitProtocol.ReadDataByIdentifier(ReadDataIdentifier.CurrentDateTime), true);
-                    // This response is read without a length check, unlike the others in this
-                    // method.
-                    DateTime currentDate = ByteArray.ToFMSDateTime(data, 3);
+                    // Without a current date the days-left values cannot be turned into dates.
+                    bool hasCurrentDate = data.Length > 0;
+                    DateTime currentDate = hasCurrentDate ? ByteArray.ToFMSDateTime(data, 3) : default(DateTime);
 
                     data = await connection.ExecuteVUCommand(VehicleUnitProtocol.ReadDataByIdentifier(ReadDataIdentifier.TimeLeftToExpiredCard), true);
-                    if (data.Length > 0)
+                    if (hasCurrentDate && data.Length > 0)
                     {
                         // Values of 250 and above are not treated as day counts, so the date is
                         // left unset.
@@ -594,7 +595,7 @@ namespace Valnenix.digiDevice
                     }
 
                     data = await connection.ExecuteVUCommand(VehicleUnitProtocol.ReadDataByIdentifier(ReadDataIdentifier.TimeLeftToDownloadCard), true);
-                    if (data.Length > 0)
+                    if (hasCurrentDate && data.Length > 0)
                     {
                         if (data[3] < 250) { info.Slot1.DriverNextDownloadDue = currentDate.AddDays(data[3]); }
                     }
@@ -875,14 +876,15 @@ namespace Valnenix.digiDevice
                             else if (ex.ErrorCode != null && ex.ErrorCode.SequenceEqual(new byte[] { 0x7F, 0x36, 0x22 }))
                             {
                                 // Tachograph communications have been reset
-                                // So restart entire connection sequence and retry the same date
+                                // So restart entire connection sequence and retry from the discarded day
                                 if (!await PrepareSerial())
                                 {
                                     OnDownloadComplete(new DownloadCompleteEventArgs(new ApplicationException(Valnenix.digiDevice.Properties.Resources.DownloadStartFailed, downloadError)));
                                     return (false, Array.Empty<byte>());
                                 }
-                                // The loop continues without advancing downloadDate, so the same
-                                // date is requested again on the restarted connection.
+                                // The loop steps back to the buffered day if there is one, else it
+                                // requests the same date again on the restarted connection.
+                                if (buffer.Length > 0) { downloadDate = downloadDate.AddDays(-1); }
                                 buffer = new byte[] { }; // Discard buffered data
                                 continue;
                             }
@@ -1123,7 +1125,8 @@ namespace Valnenix.digiDevice
                 return 0m;
             }
             var major = int.Parse(version.Substring(0, index));
-            var minor = int.Parse(version.Substring(index + 1));
+            var end = version.IndexOf(".", index + 1);
+            var minor = int.Parse(end < 0 ? version.Substring(index + 1) : version.Substring(index + 1, end - index - 1));
             // The minor part is read as hundredths. "4.10" gives 4.10 and meets the Gen2
             // threshold, while "4.1" gives 4.01 and does not.
             return major + (decimal)minor / 100m;
