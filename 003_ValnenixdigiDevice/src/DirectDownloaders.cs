@@ -212,10 +212,18 @@ namespace Valnenix.digiDevice
             {
                 BluetoothLEConnection cn = new BluetoothLEConnection(args.Id);
 
-                if (await cn.Connect())
-                    OnBluetoothLEDeviceDiscovered(new BluetoothLEDeviceDiscoveredEventArgs(args.Id, args.Name));
-
-                cn.Disconnect();
+                try
+                {
+                    if (await cn.Connect())
+                        OnBluetoothLEDeviceDiscovered(new BluetoothLEDeviceDiscoveredEventArgs(args.Id, args.Name));
+                }
+                catch
+                {
+                }
+                finally
+                {
+                    cn.Disconnect();
+                }
             }
         }
 
@@ -300,8 +308,8 @@ namespace Valnenix.digiDevice
                 // Bağlanana kadar 1 saniye arayla dene
                 bool connected = false;
                 // Retries once a second until connected. Connection exceptions count as a failed
-                // attempt; nothing but closing ends the loop early.
-                while (closing == false && connected == false)
+                // attempt; nothing but closing or cancellation ends the loop early.
+                while (closing == false && connected == false && backgroundWorker.CancellationPending == false)
                 {
                     Thread.Sleep(1000);
 
@@ -314,7 +322,7 @@ namespace Valnenix.digiDevice
                     }
                 }
 
-                while (closing == false)
+                while (closing == false && backgroundWorker.CancellationPending == false)
                 {
                     if (downloader == null)
                         downloader = new DirectDownloader(connection);
@@ -324,7 +332,8 @@ namespace Valnenix.digiDevice
                     // throw.
                     if (downloader.Identity != null)
                     {
-                        downloaders.Add(downloader.ConnectionPath, downloader);
+                        lock (downloaders)
+                            downloaders.Add(downloader.ConnectionPath, downloader);
                         OnDirectDownloaderConnected(new DirectDownloaderConnectionEventArgs(downloader));
 
                         switch (downloader.DirectDownloaderType)
@@ -335,7 +344,8 @@ namespace Valnenix.digiDevice
                                 // path.
                                 downloader.ConnectionLost += (o, ea) =>
                                 {
-                                    downloaders.Remove(downloader.ConnectionPath);
+                                    lock (downloaders)
+                                        downloaders.Remove(downloader.ConnectionPath);
                                     connections.Remove(downloader.ConnectionPath);
                                     connection.Disconnect();
 
@@ -353,7 +363,8 @@ namespace Valnenix.digiDevice
                                 // ms, so a new worker retries until the device is back.
                                 downloader.ConnectionLost += (o, ea) =>
                                 {
-                                    downloaders.Remove(downloader.ConnectionPath);
+                                    lock (downloaders)
+                                        downloaders.Remove(downloader.ConnectionPath);
                                     connections.Remove(downloader.ConnectionPath);
                                     connection.Disconnect();
 
@@ -371,8 +382,8 @@ namespace Valnenix.digiDevice
                     Thread.Sleep(100);
                 }
 
-                // Reached only once closing is set. The outer loop then ends on cancellation, or
-                // otherwise spins.
+                // Reached only once closing is set or cancellation is requested. The outer loop
+                // then ends on cancellation, or otherwise spins.
                 connection.Disconnect();
             }
         }
@@ -459,7 +470,7 @@ namespace Valnenix.digiDevice
 
         /// <summary>
         /// The keys are copied when the enumerator is created, so later additions are not seen. A
-        /// key removed meanwhile makes MoveNext throw KeyNotFoundException.
+        /// key removed meanwhile is skipped by MoveNext.
         /// </summary>
         public class Enumerator : IEnumerator
         {
@@ -472,9 +483,12 @@ namespace Valnenix.digiDevice
             {
                 index = -1;
                 this.collection = collection;
-                this.keys = new string[collection.Keys.Count];
+                lock (collection)
+                {
+                    this.keys = new string[collection.Keys.Count];
 
-                collection.Keys.CopyTo(keys, 0);
+                    collection.Keys.CopyTo(keys, 0);
+                }
             }
 
             object IEnumerator.Current
@@ -486,7 +500,7 @@ namespace Valnenix.digiDevice
             {
                 get
                 {
-                    if (index == -1 || index > collection.Count)
+                    if (index == -1 || index > keys.Length)
                         throw new IndexOutOfRangeException("Enumerator not started.");
                     else
                         return current;
@@ -495,17 +509,17 @@ namespace Valnenix.digiDevice
 
             public bool MoveNext()
             {
-                if (index < collection.Count - 1)
+                while (index < keys.Length - 1)
                 {
                     index++;
-                    current = collection[keys[index]];
-                    return true;
+                    lock (collection)
+                    {
+                        if (collection.TryGetValue(keys[index], out current))
+                            return true;
+                    }
                 }
-                else
-                {
-                    index = collection.Count;
-                    return false;
-                }
+                index = keys.Length;
+                return false;
             }
 
             public void Reset()
@@ -551,8 +565,11 @@ namespace Valnenix.digiDevice
             }
 
             DirectDownloader downloader;
-            downloaders.TryGetValue(deviceId, out downloader);
-            downloaders.Remove(deviceId);
+            lock (downloaders)
+            {
+                downloaders.TryGetValue(deviceId, out downloader);
+                downloaders.Remove(deviceId);
+            }
             connections.Remove(deviceId);
             if (downloader != null)
             {
