@@ -7,15 +7,14 @@ using Valnenix.System;
 namespace Valnenix.digiDevice
 {
     /// <summary>
-    /// 12-byte settings block.
+    /// 23-byte settings block.
     /// </summary>
     public class FMSGPSModConfiguration : DeviceConfiguration, IXmlSerializable
     {
         private FMSGPSModConfiguration()
             : this(new byte[maxSize])
         {
-            // Only indices 0-11 exist, so the getters and setters for bytes 12 and above throw
-            // IndexOutOfRangeException unless a longer array was passed in.
+            // Indices 0-22 exist, covering every offset the getters and setters use.
             for (var i = 0; i < maxSize; i++) data[i] = 0xFF;
         }
 
@@ -23,7 +22,7 @@ namespace Valnenix.digiDevice
         {
         }
 
-        private static int maxSize = 12;
+        private static int maxSize = 23;
 
         private FeatureControlFMSGPSMod featureControl = null;
 
