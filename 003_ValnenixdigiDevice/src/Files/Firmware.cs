@@ -29,7 +29,14 @@ namespace Valnenix.digiDevice.Files
 				fileHeaderType = fileContentsLocal[8];
 
 				fileHeader = ByteArray.Subbyte(fileContentsLocal, 0, 64);
-				languageHeader = ByteArray.Subbyte(fileContentsLocal, 65536, 16);
+				if (fileContentsLocal.Length >= 65536 + 16)
+				{
+					languageHeader = ByteArray.Subbyte(fileContentsLocal, 65536, 16);
+				}
+				else
+				{
+					languageHeader = new byte[16] { 0xFF, 0xFF, 0xFF, 0xFF, 0xFF, 0xFF, 0xFF, 0xFF, 0xFF, 0xFF, 0xFF, 0xFF, 0xFF, 0xFF, 0xFF, 0xFF };
+				}
 				fileContents = fileContentsLocal;
 			}
 		}
