@@ -5,6 +5,7 @@ using ObveRix.Cryptography;
 using Valnenix.digiDevice.Domain;
 using Valnenix.digiDevice.Properties;
 using System;
+using System.Linq;
 using System.Threading;
 using System.Threading.Tasks;
 using Valnenix.digiDevice;
@@ -142,7 +143,7 @@ namespace Valnenix.digiDevice
         private Task mqttClient_ApplicationMessageReceived(MqttApplicationMessageReceivedEventArgs e)
         {
             // Process the received message
-            received = e.ApplicationMessage.PayloadSegment.Array;
+            received = e.ApplicationMessage.PayloadSegment.ToArray();
             dataReceived = true;
             return Task.CompletedTask;
         }
