@@ -707,11 +707,13 @@ namespace Valvatec.SmartanalysisD.UploadClient.Library
             selectedShiftsCardDownloadInfo.IsNewDriver = getDriverDataResult.IsNewDriver;
             selectedShiftsCardDownloadInfo.MandateSelectShifts = getDriverDataResult.MandateSelectShifts;
             selectedShiftsCardDownloadInfo.DailyRecords = DailyRecords.NewDailyRecords(driverCardDownloadInfo.DriverCardMasterFile);
-            // This needs AllDates to have at least one entry; an empty card download throws here.
             // Shifts are taken from the earliest date on the card rather than from the analysis
-            // start date.
-            selectedShiftsCardDownloadInfo.DriverShifts = Valvatec.Smartanalysis.Dtco.BusinessObjects.DriverShifts.GetDriverShiftsWithChildrenNew(driverCardDownloadInfo.DriverCardMasterFile, driverCardDownloadInfo.AllDates[0], DateTime.UtcNow);
-            selectedShiftsCardDownloadInfo.TachoRecords = TachoRecords.NewTachoRecords(selectedShiftsCardDownloadInfo.DriverShifts, selectedShiftsCardDownloadInfo.UnknownVehicles, getDriverDataResult.DriverHomeDepotJourneyType);
+            // start date. A card without activity days has none.
+            if (driverCardDownloadInfo.AllDates.Length > 0)
+            {
+              selectedShiftsCardDownloadInfo.DriverShifts = Valvatec.Smartanalysis.Dtco.BusinessObjects.DriverShifts.GetDriverShiftsWithChildrenNew(driverCardDownloadInfo.DriverCardMasterFile, driverCardDownloadInfo.AllDates[0], DateTime.UtcNow);
+              selectedShiftsCardDownloadInfo.TachoRecords = TachoRecords.NewTachoRecords(selectedShiftsCardDownloadInfo.DriverShifts, selectedShiftsCardDownloadInfo.UnknownVehicles, getDriverDataResult.DriverHomeDepotJourneyType);
+            }
           }
           else
           {

@@ -61,9 +61,9 @@ namespace Library.Tests
             Assert.True(condition());
         }
 
-        private static DriverCardDownloadInfo CardDownload(int depotId)
+        private static DriverCardDownloadInfo CardDownload(int depotId, bool withActivity = true)
         {
-            return (DriverCardDownloadInfo)Downloads.NewDownloads().AddDownload(new DigitalFile { Contents = TachoFileBuilder.DriverCard(false) }, "card.ddd", depotId, 3);
+            return (DriverCardDownloadInfo)Downloads.NewDownloads().AddDownload(new DigitalFile { Contents = TachoFileBuilder.DriverCard(false, withActivity) }, "card.ddd", depotId, 3);
         }
 
         [Fact]
@@ -169,6 +169,17 @@ namespace Library.Tests
 
             Assert.Null(analysed);
             Assert.Null(selected);
+        }
+
+        [Fact]
+        public void ShiftSelectionOfACardWithoutActivityHasNoShifts()
+        {
+            DriverCardDownloadInfo analysed, selected;
+
+            Shared.Value.DoDriverCardAnalysis(CardDownload(NorthDepot, false), "en-GB", true, true, out analysed, out selected, true);
+
+            Assert.NotNull(analysed);
+            Assert.Null(selected.TachoRecords);
         }
 
         [Fact]

@@ -49,22 +49,23 @@ namespace Valvatec.TestData
 
 		/// <summary>
 		/// A driver card download (.ddd): tag (FID + appendix), 2-byte length, value; signatures
-		/// under appendix 01 (Gen1, 128 bytes) and 03 (Gen2, 64 bytes).
+		/// under appendix 01 (Gen1, 128 bytes) and 03 (Gen2, 64 bytes). Without activity, the activity
+		/// file holds no day record, as on a new card.
 		/// </summary>
-		public static byte[] DriverCard(bool generation2)
+		public static byte[] DriverCard(bool generation2, bool withActivity = true)
 		{
 			MemoryStream file = new MemoryStream();
 			Tlv(file, 0x000200, Filled(25, 0x11));
 			Tlv(file, 0x000500, Filled(8, 0x22));
-			WriteApplication(file, 0x00, generation2);
+			WriteApplication(file, 0x00, generation2, withActivity);
 			if (generation2)
 			{
-				WriteApplication(file, 0x02, generation2);
+				WriteApplication(file, 0x02, generation2, withActivity);
 			}
 			return file.ToArray();
 		}
 
-		private static void WriteApplication(MemoryStream file, byte appendix, bool generation2)
+		private static void WriteApplication(MemoryStream file, byte appendix, bool generation2, bool withActivity)
 		{
 			bool g2 = appendix == 0x02;
 			int signature = g2 ? 64 : 128;
@@ -103,7 +104,7 @@ namespace Valvatec.TestData
 			Signed(file, 0x052100 | appendix, Filled(53, 0x20), signature);
 			Signed(file, 0x050200 | appendix, new byte[(g2 ? 11 : 6) * eventsPerType * 24], signature);
 			Signed(file, 0x050300 | appendix, new byte[2 * faultsPerType * 24], signature);
-			Signed(file, 0x050400 | appendix, Activity(activityLength), signature);
+			Signed(file, 0x050400 | appendix, withActivity ? Activity(activityLength) : new byte[4 + activityLength], signature);
 			Signed(file, 0x050500 | appendix, VehiclesUsed(vehicleRecords, vehicleSize), signature);
 			Signed(file, 0x050600 | appendix, new byte[(g2 ? 2 + placeRecords * 21 : 1 + placeRecords * 10)], signature);
 			Signed(file, 0x050700 | appendix, new byte[19], signature);

@@ -43,6 +43,15 @@ Public Class DriverCardJobTests
     End Sub
 
     <Fact>
+    Public Sub RenewedCardWithoutActivityOfAKnownDriverIsUploaded()
+        Dim card As New CardInReader(withActivity:=False)
+        ' The service has this driver's uploads from the old card.
+        File.WriteAllText(Path.Combine(StandIn.RecordsFolder, "upload-old-card.txt"), "Driver: " & TachoFileBuilder.IssuingMemberState & "/" & card.Number.Substring(0, TachoFileBuilder.DriverIdentification.Length) & vbLf)
+        Dim uploads As List(Of String) = RunWithCard(card, 10, Nothing, Nothing)
+        Assert.Contains("Operation: QueueSmartcardUpload", uploads.Single())
+    End Sub
+
+    <Fact>
     Public Sub CardInTheReaderAtTheFirstStartIsUploadedForTheDepotThenChosen()
         Dim card As New CardInReader()
         ' The card is in the reader before the program starts, and no depot is saved yet.
@@ -260,10 +269,10 @@ Public Class DriverCardJobTests
         Public Property HeadingAfterRemoval As String
         Public Property InsertedAt As DateTime
 
-        Public Sub New()
+        Public Sub New(Optional withActivity As Boolean = True)
             Dim driver As String = "DB" & DateTime.UtcNow.Ticks.ToString().Substring(6, 12)
             Number = driver & TachoFileBuilder.CardNumber.Substring(TachoFileBuilder.DriverIdentification.Length)
-            Dim image As Byte() = TachoFileBuilder.DriverCard(False)
+            Dim image As Byte() = TachoFileBuilder.DriverCard(False, withActivity)
             Dim from As Byte() = Encoding.ASCII.GetBytes(TachoFileBuilder.DriverIdentification)
             For position As Integer = 0 To image.Length - from.Length
                 If image.Skip(position).Take(from.Length).SequenceEqual(from) Then Encoding.ASCII.GetBytes(driver).CopyTo(image, position)

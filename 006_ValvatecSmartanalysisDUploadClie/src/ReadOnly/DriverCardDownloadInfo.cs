@@ -363,7 +363,9 @@ namespace Valvatec.SmartanalysisD.UploadClient.Library.ReadOnly
 
 			DateTime[] dates = this.AllDates;
 			// Shifts span the first to the last active date. If the card has no activity days,
-			// First() throws InvalidOperationException.
+			// no shifts or tacho records are built.
+			if (dates.Length == 0)
+				return;
 			this.DriverShifts = DriverShifts.GetDriverShiftsWithChildrenNew(this.DriverCardMasterFile, dates.First(), dates.Last());
 			this.TachoRecords = TachoRecords.NewTachoRecords(this.DriverShifts);
 		}
