@@ -110,12 +110,21 @@ namespace Valvatec.SmartanalysisD.UploadClient.Library
     }
 
     /// <summary>
-    /// This is called after every successful AuthenticateUser. Each call subscribes again to the
-    /// static Callback events, so a second sign-in in the same process adds another handler to
-    /// them.
+    /// This is called after every successful AuthenticateUser. Each call first stops the previous
+    /// request manager and removes the earlier handlers from the static Callback events before
+    /// subscribing again.
     /// </summary>
     private void InitialiseDisconnectedServiceAgent(IProxyAttributes extendedAttributes)
     {
+      if (_disconnectedAgentRequestManager != null)
+      {
+        _disconnectedAgentRequestManager.StopAutomaticDispatch();
+        _disconnectedAgentRequestManager.RequestQueue.RequestEnqueued -= new EventHandler<RequestEnqueuedEventArgs>(OnRequestEnqueued);
+        _disconnectedAgentRequestManager.RequestDispatched -= new EventHandler<RequestDispatchedEventArgs>(OnRequestDispatched);
+      }
+      DSA.DigitalSmartManagerServiceClient.Callback.QueueSmartcardUploadReturn -= new EventHandler<DSA.DigitalSmartManagerServiceClient.QueueSmartcardUploadReturnEventArgs>(OnQueueSmartcardUploadReturn);
+      DSA.DigitalSmartManagerServiceClient.Callback.RequestException -= new EventHandler<DSA.DigitalSmartManagerServiceClient.RequestExceptionEventArgs>(OnRequestException);
+
       _disconnectedAgentRequestManager = ExtendedDatabaseRequestManagerInitializer.Initialize("QueueDatabase", extendedAttributes);
 
       //subscribe to events from the disconnected agent components.
@@ -508,8 +517,7 @@ namespace Valvatec.SmartanalysisD.UploadClient.Library
 
       // Each pass counts up before it runs. With the limit at 2, a pass that throws returns its
       // error result at the second try (2 >= 2), so at most two calls are made. A call that
-      // returns normally but with IsAuthenticated false leaves done unset, so the loop runs again,
-      // up to three calls in all (tries 1, 2 and 3).
+      // returns normally, with IsAuthenticated true or false, sets done and ends the loop.
       while (!done && tries++ <= _retryCountLimit)
       {
         try
@@ -542,6 +550,7 @@ namespace Valvatec.SmartanalysisD.UploadClient.Library
           {
             //Clear the service client otherwise further attempts to use it on this occasion only, after it is disposed.
             ClearServiceProxy();
+            done = true;
           }
         }
         catch (EndpointNotFoundException ex)
@@ -578,6 +587,7 @@ namespace Valvatec.SmartanalysisD.UploadClient.Library
                 IsAuthenticated = false,
                 IsAccountLocked = false
               };
+              return result;
             }
           }
           //Clear service proxy
@@ -893,15 +903,14 @@ namespace Valvatec.SmartanalysisD.UploadClient.Library
       try
       {
         // The completed flag is set only after subscribers have run. If EndGetIsNewDriver or a
-        // handler throws, the errored flag is set and the exception is rethrown on the callback
-        // thread.
+        // handler throws, the errored flag is set and the exception is not passed on, as the
+        // callback thread has no caller to handle it.
         OnGetIsNewDriverAsyncCompleted(this, ((DigitalSmartManagerServiceClient)result.AsyncState).EndGetIsNewDriver(result));
         HasGetIsNewDriverAsyncCompleted = true;
       }
       catch (Exception)
       {
         HasGetIsNewDriverAsyncErrored = true;
-        throw;
       }
     }
 

@@ -23,6 +23,7 @@ namespace Valvatec.SmartClient.DisconnectedAgent
 		private readonly ConnectionMonitor _connectionMonitor;
 		private readonly AutoResetEvent _dispatchSignal = new AutoResetEvent(false);
 		private Thread _dispatchThread;
+		private volatile bool _dispatchStopped;
 
 		public event EventHandler<RequestDispatchedEventArgs> RequestDispatched;
 
@@ -51,6 +52,12 @@ namespace Valvatec.SmartClient.DisconnectedAgent
 			_dispatchThread.Start();
 		}
 
+		public void StopAutomaticDispatch()
+		{
+			_dispatchStopped = true;
+			_dispatchSignal.Set();
+		}
+
 		public void RequeueDeadLetterRequests()
 		{
 			_requestQueue.RequeueDeadLetters();
@@ -58,7 +65,7 @@ namespace Valvatec.SmartClient.DisconnectedAgent
 
 		private void DispatchLoop()
 		{
-			while (true)
+			while (!_dispatchStopped)
 			{
 				if (_connectionMonitor.IsConnected)
 				{
