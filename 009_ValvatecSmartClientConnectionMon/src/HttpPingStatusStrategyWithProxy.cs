@@ -112,15 +112,14 @@ namespace Valvatec.SmartClient.ConnectionMonitor
             int i = 0;
 
             // i starts at 0 and the bound is inclusive, so up to four requests are made (attempts
-            // 0 to 3). i only advances in the catch, and the loop stops as soon as retval turns
+            // 0 to 3). i advances after every attempt, and the loop stops as soon as retval turns
             // true.
             while (i <= MaxRetryAttempts && retval == false)
             {
                 try
                 {
-                    // Input that is not an absolute URI makes the Uri constructor throw
-                    // UriFormatException, which the WebException handler below does not catch.
-                    HttpWebRequest req = (HttpWebRequest)WebRequest.Create(new Uri(hostnameOrAddress));
+                    // A plain host name without a scheme is treated as an http address.
+                    HttpWebRequest req = (HttpWebRequest)WebRequest.Create(new UriBuilder(hostnameOrAddress).Uri);
 
                     req.Timeout = 5000; //... 5 seconds
 
@@ -137,6 +136,7 @@ namespace Valvatec.SmartClient.ConnectionMonitor
                     {
                         retval = DoesResponseStatusCodeIndicateOnlineStatus(response);
                     }
+                    i++;
                 }
                 catch (System.Net.WebException wex)
                 {
@@ -172,6 +172,10 @@ namespace Valvatec.SmartClient.ConnectionMonitor
                     // The exception's status decides the result. A status counted as online ends
                     // the loop without another request.
                     retval = DoesWebExceptionStatusIndicateOnlineStatus(wex);
+                    if (wex.Response != null)
+                    {
+                        wex.Response.Close();
+                    }
                 }
             }
             return retval;

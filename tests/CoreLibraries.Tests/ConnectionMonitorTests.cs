@@ -30,6 +30,8 @@ namespace CoreLibraries.Tests
             var strategy = new HttpPingStatusStrategyWithProxy();
 
             Assert.True(strategy.IsAlive(_standIn.PingUrl));
+            // A host without a scheme is an http address.
+            Assert.True(strategy.IsAlive(_standIn.PingUrl.Replace("http://", "")));
             Assert.False(strategy.IsAlive("http://127.0.0.1:" + closedPort + "/ping"));
         }
 
