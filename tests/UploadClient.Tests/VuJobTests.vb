@@ -65,7 +65,7 @@ Public Class VuJobTests
     End Sub
 
     ''' <summary>
-    ''' A drive with less than a quarter free asks to move its files to a backup folder (G38); with no
+    ''' A drive with less than a quarter free asks to move its files to a backup folder; with no
     ''' destination set (the App.config default) the files are still on the drive and are moved there.
     ''' </summary>
     <Fact>
@@ -174,7 +174,7 @@ Public Class VuJobTests
 
     ''' <summary>
     ''' Open file: a VU file is queued as a VU upload once the location is confirmed, and nothing when
-    ''' it is not; opening several files queues each, the driver card too, as VU uploads (G30).
+    ''' it is not; opening several files queues each, the driver card too, as VU uploads.
     ''' </summary>
     <Fact>
     Public Sub OpenedFilesAreQueuedForTheConfirmedLocation()
