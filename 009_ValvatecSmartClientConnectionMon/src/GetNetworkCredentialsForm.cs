@@ -21,7 +21,7 @@ namespace Valvatec.SmartClient.ConnectionMonitor
 		{
 			//This call is required by the Windows Form Designer.
 			InitializeComponent();
-			System.Drawing.Icon Icon = System.Drawing.Icon.ExtractAssociatedIcon(Assembly.GetEntryAssembly().Location);
+			System.Drawing.Icon entryIcon = System.Drawing.Icon.ExtractAssociatedIcon(Assembly.GetEntryAssembly().Location);
 			// This runs after InitializeComponent, so the configured title replaces the one
 			// applied from resources.
 			if (Valvatec.SmartClient.ConnectionMonitor.Properties.Settings.Default["webProxyCredentialsFormHeader"] != null)
@@ -29,9 +29,9 @@ namespace Valvatec.SmartClient.ConnectionMonitor
 				this.Text = Valvatec.SmartClient.ConnectionMonitor.Properties.Settings.Default["webProxyCredentialsFormHeader"].ToString();
 			}
 			
-			if (Icon != null)
+			if (entryIcon != null)
 			{
-				this.Icon = Icon;
+				this.Icon = entryIcon;
 			}
 			
 			this.Load += new System.EventHandler(this.GetNetworkCredentialsForm_Load);

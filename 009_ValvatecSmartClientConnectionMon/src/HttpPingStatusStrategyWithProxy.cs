@@ -165,7 +165,7 @@ namespace Valvatec.SmartClient.ConnectionMonitor
                             // The credentials go on the process-wide default proxy, so the next
                             // retry and other requests through that proxy send them. Cancelling
                             // leaves the proxy unchanged.
-                            System.Net.WebRequest.DefaultWebProxy.Credentials = (ICredentials)CredsForm.NewCredentials; //... set the credentials to the proxies
+                            System.Net.WebRequest.DefaultWebProxy.Credentials = CredsForm.NewCredentials; //... set the credentials to the proxies
                         }
                     }
                     i++;
@@ -228,8 +228,7 @@ namespace Valvatec.SmartClient.ConnectionMonitor
         private static bool DoesResponseStatusCodeExplicitlyIndicateOfflineStatus(HttpWebResponse response)
         {
             bool retval;
-            HttpStatusCode switchExpr3568491 = response.StatusCode;
-            switch (switchExpr3568491)
+            switch (response.StatusCode)
             {
                 case HttpStatusCode.BadRequest: /*400*/
                 case HttpStatusCode.ProxyAuthenticationRequired: /*407*/
