@@ -22,7 +22,7 @@ namespace Valvatec.SmartanalysisD.UploadClient.Library
             // the week it ends. Other days step back (day - 1), e.g. Wednesday (3) goes back 2
             // days to Monday. The time of day is dropped and the result is always midnight on a
             // Monday.
-            if ((int)(pDateTime.DayOfWeek) == 0)
+            if (pDateTime.DayOfWeek == DayOfWeek.Sunday)
                 return new DateTime(pDateTime.Year, pDateTime.Month, pDateTime.Day, 0, 0, 0).AddDays(-6);
             else
                 return new DateTime(pDateTime.Year, pDateTime.Month, pDateTime.Day, 0, 0, 0).AddDays(-1 * ((int)(pDateTime.DayOfWeek) - 1));

@@ -21,7 +21,7 @@ namespace Library.Tests
             Assert.Equal(TachoFileBuilder.CardNumber, card.CardNumber);
             Assert.Equal(new[] { 1, 2, 3, 5 }.Select(d => TachoFileBuilder.WeekStart.AddDays(d)), card.AllDates);
             Assert.Equal(4, card.TachoRecords.Count);
-            Assert.Equal(TachoFileBuilder.DriverIdentification, DriverCardDownloadInfo.GetTachocard1(TachoFileBuilder.DriverCard(false)));
+            Assert.Equal(TachoFileBuilder.DriverIdentification, DriverCardDownloadInfo.GetDriverIdentification(TachoFileBuilder.DriverCard(false)));
         }
 
         [Fact]

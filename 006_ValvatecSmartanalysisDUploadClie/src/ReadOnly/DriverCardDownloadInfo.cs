@@ -376,14 +376,12 @@ namespace Valvatec.SmartanalysisD.UploadClient.Library.ReadOnly
 		/// Reads only the identification file of a card buffer and returns the driver
 		/// identification. Null or empty input returns an empty string.
 		/// </summary>
-		public static string GetTachocard1(byte[] pContents)
+		public static string GetDriverIdentification(byte[] pContents)
 		{
 			string retVal = "";
 
 			try
 			{
-				var szDownloadFile = pContents;
-
 				if (pContents == null || pContents.Length == 0)
 				{
 					return string.Empty;
@@ -391,11 +389,9 @@ namespace Valvatec.SmartanalysisD.UploadClient.Library.ReadOnly
 
 				using (var reader = new DigitalTachoCardFileReader())
 				{
-					DriverCardNumber dnum;
-
 					reader.SourceDeviceInfo = new DigitalTachoFileReaderSourceDeviceInfo()
 					{
-						ContentsBuffer = szDownloadFile,
+						ContentsBuffer = pContents,
 					};
 
 
@@ -409,10 +405,7 @@ namespace Valvatec.SmartanalysisD.UploadClient.Library.ReadOnly
 					DriverCardHolderIdentification driverCardHolderIdentification = driverCardIdentificationFile.DriverCardHolderIdentification;
 
 
-					dnum = driverCardIdentification.CardNumber;
-
-
-					retVal = dnum.DriverIdentification;
+					retVal = driverCardIdentification.CardNumber.DriverIdentification;
 
 				}
 			}
