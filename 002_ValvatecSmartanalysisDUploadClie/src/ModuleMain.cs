@@ -464,18 +464,18 @@ namespace Valvatec.SmartanalysisD.UploadClient.GarnoVan
 					if (readBinaryRetVal.Status == 0x6700) // Wrong length 
 					{
 						byte newreadlength = (byte)(fileReadSize/2);
-						byte offsetnew = (byte)(fileReadSize - newreadlength);
+						byte step = (byte)(fileReadSize - newreadlength);
 
 						do
 						{
-							offsetnew /= 2;
+							step /= 2;
 
 							readBinaryRetVal = iCard.ReadBinary(offset, newreadlength);
 
 							// When the step has shrunk to zero and the read succeeds, the file
 							// ends at this length. bytesToRead is shrunk so that both the loop and
 							// the remainder read stop here.
-							if (readBinaryRetVal.IsSuccessful && offsetnew == 0)
+							if (readBinaryRetVal.IsSuccessful && step == 0)
 							{
 								bytesToRead = bytesRead + newreadlength;
 
@@ -483,11 +483,11 @@ namespace Valvatec.SmartanalysisD.UploadClient.GarnoVan
 							}
 							else if (readBinaryRetVal.IsSuccessful)
 							{
-								newreadlength = (byte)(newreadlength + (offsetnew <= 0 ? 1 : offsetnew));
+								newreadlength = (byte)(newreadlength + (step <= 0 ? 1 : step));
 							}
 							else if (!readBinaryRetVal.IsSuccessful && readBinaryRetVal.Status == 0x6700)
 							{
-								newreadlength = (byte)(newreadlength - (offsetnew <= 0 ? 1 : offsetnew));
+								newreadlength = (byte)(newreadlength - (step <= 0 ? 1 : step));
 							}
 							else
 							{
@@ -497,7 +497,7 @@ namespace Valvatec.SmartanalysisD.UploadClient.GarnoVan
 							// The probed length is clamped so it never exceeds the 255-byte chunk
 							// size.
 							newreadlength = newreadlength > fileReadSize ? fileReadSize : newreadlength;
-						} while (offsetnew >= 0);
+						} while (step >= 0);
 
 						readBinaryRetVal = iCard.ReadBinary(offset, newreadlength);
 					}
@@ -546,31 +546,31 @@ namespace Valvatec.SmartanalysisD.UploadClient.GarnoVan
 		{
 			// PSO:HASH makes the card hash the EF that was just read. It must come right after
 			// CardReadBinary, before any other select.
-			APDUCommand cmdGetChallenge = new APDUCommand(0x80, 0x2A, 0x90, 0x00, null); // PSO:HASH
-			APDUResponse rspGetChallenge = iCard.Transmit(cmdGetChallenge);
+			APDUCommand psoCommand = new APDUCommand(0x80, 0x2A, 0x90, 0x00, null); // PSO:HASH
+			APDUResponse psoResponse = iCard.Transmit(psoCommand);
 
-			if (!rspGetChallenge.IsSuccessful)
+			if (!psoResponse.IsSuccessful)
 			{
 				OnDeviceException(
 					new SourceDeviceExceptionEventArgs("SendCommand to card failed. CardCommandAPDU: " +
-					                                   cmdGetChallenge + " ; CardResponseAPDU: " + rspGetChallenge));
+					                                   psoCommand + " ; CardResponseAPDU: " + psoResponse));
 				return null;
 			}
 
 			// The expected signature length differs by generation: 0x80 bytes for Gen1 and 0x40
 			// for others.
-			cmdGetChallenge = new APDUCommand(0x00, 0x2A, 0x9E, 0x9A, null, // PSO:COMPUTE DIGITAL SIGNATURE
+			psoCommand = new APDUCommand(0x00, 0x2A, 0x9E, 0x9A, null, // PSO:COMPUTE DIGITAL SIGNATURE
 				mExistingCardGeneration == GenerationEnum.GenerationOne ? (byte)0x80 : (byte)0x40);
-			rspGetChallenge = iCard.Transmit(cmdGetChallenge);
+			psoResponse = iCard.Transmit(psoCommand);
 
-			if (!rspGetChallenge.IsSuccessful)
+			if (!psoResponse.IsSuccessful)
 			{
 				OnDeviceException(
 					new SourceDeviceExceptionEventArgs("SendCommand to card failed. CardCommandAPDU: " +
-					                                   cmdGetChallenge + " ; CardResponseAPDU: " + rspGetChallenge));
+					                                   psoCommand + " ; CardResponseAPDU: " + psoResponse));
 				return null;
 			}
-			return rspGetChallenge.Data;
+			return psoResponse.Data;
 		}
 
 		private bool CardUpdateBinary(byte[] bytesToWrite)
