@@ -89,7 +89,7 @@ namespace Valvatec.SmartanalysisD.UploadClient.ValnenixDigiDevice
             // text is shown instead, and nothing at all during a firmware update.
             if(BackingUpFiles)
             {
-                this.CurrentDevice.Message(1, 2, 19, 5, $"Moving files to PC please wait....");
+                this.CurrentDevice.Message(1, 2, 19, 5, "Moving files to PC please wait....");
                 OnFileReadProgress(new FileReadProgressEventArgs("", FileReadState.Reading, progress));
             }
             else if(!FirmwareUpdate) 
@@ -98,7 +98,7 @@ namespace Valvatec.SmartanalysisD.UploadClient.ValnenixDigiDevice
                 // files and {2} percent; a null or malformed string throws from inside the
                 // Progress event.
                 string message = string.Format(FileProgressString, CurrentFileNumber, NumberOfFiles, progress);
-                this.CurrentDevice.Message(1, 2, 19, 5, $"{message}");
+                this.CurrentDevice.Message(1, 2, 19, 5, message);
                 OnFileReadProgress(new FileReadProgressEventArgs("", FileReadState.Reading, progress));
             }
         }
@@ -126,11 +126,11 @@ namespace Valvatec.SmartanalysisD.UploadClient.ValnenixDigiDevice
                 // rebooted without being read; the reconnect after the reboot comes back through
                 // this handler and is then read.
                 digivu2Configuration conf = (digivu2Configuration)e.Device.DeviceConfiguration;
-                MassStorageControl power = conf.MassStorageControl;
-                if (power.Enabled)
+                MassStorageControl massStorage = conf.MassStorageControl;
+                if (massStorage.Enabled)
                 {
-                    power.Enabled = false;
-                    conf.MassStorageControl = power;
+                    massStorage.Enabled = false;
+                    conf.MassStorageControl = massStorage;
                     e.Device.DeviceConfiguration = conf;
                     e.Device.Reboot();
                     return;
