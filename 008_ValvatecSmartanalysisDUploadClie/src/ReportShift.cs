@@ -29,8 +29,7 @@ namespace Valvatec.SmartanalysisD.UploadClient.ReportData
 
             this.TachoRecords = new List<ReportTachoRecord>();
             // Each record is tagged with this shift's id, so Shiftid must be set before this line.
-            List<ReportTachoRecord> records = shift.TachoRecords.Select(t => new ReportTachoRecord(t, this.Shiftid)).ToList();
-            this.TachoRecords.AddRange(records);
+            this.TachoRecords.AddRange(shift.TachoRecords.Select(t => new ReportTachoRecord(t, this.Shiftid)));
         }
 
         public bool IsFerryCrossingInShift { get; set; }

@@ -46,8 +46,7 @@ namespace Valvatec.SmartanalysisD.UploadClient.ReportData
             this.WDTTotalFormatted = Utilities.GetMinsAsHoursAndMins(WDT);
             this.TotalTimeFormatted = Utilities.GetMinsAsHoursAndMins(Total);
             // Reads the TachoRecordID property set above, so this line must stay after it.
-            List<ReportActivityInfo> activities = tachoRecord.ActivityChangeInfos.Select(a => new ReportActivityInfo(a, TachoRecordID)).ToList();
-            this.Activities.AddRange(activities);
+            this.Activities.AddRange(tachoRecord.ActivityChangeInfos.Select(a => new ReportActivityInfo(a, TachoRecordID)));
         }
 
         public DateTime DrivingDateTime { get; set; }
@@ -151,7 +150,7 @@ namespace Valvatec.SmartanalysisD.UploadClient.ReportData
             this.ActivityCode = activityChangeInfo.ActivityCode;
             // A missing card id becomes -1, so consumers cannot tell an absent card from a real id
             // of -1.
-            this.CardId = activityChangeInfo.CardId.HasValue ? activityChangeInfo.CardId.Value : (long) - 1;
+            this.CardId = activityChangeInfo.CardId.HasValue ? activityChangeInfo.CardId.Value : -1;
             this.CardStatus = activityChangeInfo.CardStatus;
             this.CardStatusString = activityChangeInfo.CardStatus.ToString();
             this.CreatedDate = activityChangeInfo.CreatedDate;
