@@ -635,7 +635,7 @@ namespace Valnenix.digiDevice
 				byte[] block = new byte[0x00000100];
 				// Read may return fewer than 0x100 bytes only on the last block; a zero return
 				// means end of file and ends the loop.
-				length = reader.Read(block, 0, (int)0x00000100);
+				length = reader.Read(block, 0, 0x00000100);
 
 				// Check if reached end of file
 				if (length == 0)

@@ -225,7 +225,7 @@ namespace Valnenix.digiDevice
                     break;
             }
 
-            bool notRead = true;
+            bool retryAllowed = true;
             while (true)
                 try
                 {
@@ -245,7 +245,7 @@ namespace Valnenix.digiDevice
                 {
                     // The first failure earns one more attempt after a short pause. A further
                     // failure gives up with null.
-                    if (notRead) notRead = false;
+                    if (retryAllowed) retryAllowed = false;
                     else return null;
 
                     Thread.Sleep(100);
@@ -255,7 +255,7 @@ namespace Valnenix.digiDevice
                 {
                     // The first DigiDeviceException earns one more attempt. A second one gives up
                     // with null.
-                    if (notRead) notRead = false;
+                    if (retryAllowed) retryAllowed = false;
                     else return null;
 
                     continue;

@@ -469,7 +469,7 @@ namespace Valnenix.digiDevice
 								response = connection.ExecuteCommand(Protocol.OriginalDownloadLogDirectory((byte)id));
 								break;
 							case FileSystem.SD:
-								response = connection.ExecuteCommand(Protocol.SDDownloadLogDirectory((ushort)id));
+								response = connection.ExecuteCommand(Protocol.SDDownloadLogDirectory(id));
 								break;
 							default:
 								throw new FileSystemUnknownException();
@@ -1265,8 +1265,7 @@ namespace Valnenix.digiDevice
 
 		public MobileNetworkInfo MobileNetworkInfo()
 		{
-			byte[] version = new byte[0];
-			version = connection.ExecuteCommand(Protocol.ConfigRead(112));
+			byte[] version = connection.ExecuteCommand(Protocol.ConfigRead(112));
 			byte[] connectedNetwork = new byte[0];
 			try
 			{

@@ -359,11 +359,11 @@ namespace Valnenix.digiDevice
                 // IA5 to the end of the response.
                 if ((data[3] & 255) <= 16)
                 {
-                    manufacturerName = ByteArray.ToString((byte[])data, 3, 36).Trim();
+                    manufacturerName = ByteArray.ToString(data, 3, 36).Trim();
                 }
                 else
                 {
-                    manufacturerName = ByteArray.ToIA5String((byte[])data, 3, data.Length - 3);
+                    manufacturerName = ByteArray.ToIA5String(data, 3, data.Length - 3);
                 }
 
                 if (manufacturerName.Contains("Continental") || manufacturerName.Contains("Siemens"))
@@ -391,10 +391,10 @@ namespace Valnenix.digiDevice
                 info.ManufacturerCode = tachographManufacturer;
 
                 data = await connection.ExecuteVUCommand(VehicleUnitProtocol.ReadDataByIdentifier(ReadDataIdentifier.TachographPartNumber));
-                info.vuPartNumber = ByteArray.ToIA5String((byte[])data, 3, data.Length - 3).Trim();
+                info.vuPartNumber = ByteArray.ToIA5String(data, 3, data.Length - 3).Trim();
 
                 data = await connection.ExecuteVUCommand(VehicleUnitProtocol.ReadDataByIdentifier(ReadDataIdentifier.TachographSoftwareNumber));
-                info.vuSoftwareNumber = ByteArray.ToIA5String((byte[])data, 3, data.Length - 3).Trim();
+                info.vuSoftwareNumber = ByteArray.ToIA5String(data, 3, data.Length - 3).Trim();
             }
             catch (DigiDeviceException)
             {
@@ -473,12 +473,11 @@ namespace Valnenix.digiDevice
             try
             {
                 var data = await connection.ExecuteVUCommand(VehicleUnitProtocol.ReadDataByIdentifier(ReadDataIdentifier.VehicleIdentificationNumber));
-                info.VIN = ByteArray.ToIA5String((byte[])data, 3, 17).Trim();
+                info.VIN = ByteArray.ToIA5String(data, 3, 17).Trim();
                 data = await connection.ExecuteVUCommand(VehicleUnitProtocol.ReadDataByIdentifier(ReadDataIdentifier.RegisteringMemberState));
-                Encoding encoding1 = TachographEncoding.GetEncoding(1);
-                info.RMS = encoding1.GetString(ByteArray.Subbyte(data, 3, 3)).Trim();
+                info.RMS = TachographEncoding.GetEncoding(1).GetString(ByteArray.Subbyte(data, 3, 3)).Trim();
                 data = await connection.ExecuteVUCommand(VehicleUnitProtocol.ReadDataByIdentifier(ReadDataIdentifier.VehicleRegistration));
-                info.VRN = ByteArray.ToString((byte[])data, 3, 14).Trim();
+                info.VRN = ByteArray.ToString(data, 3, 14).Trim();
 
                 data = await connection.ExecuteVUCommand(VehicleUnitProtocol.ReadDataByIdentifier(ReadDataIdentifier.TachographNextMandatoryDownloadDate), true);
                 if (data.Length > 0)
@@ -531,18 +530,18 @@ namespace Valnenix.digiDevice
                     // length is read from offset 3.
                     if (data.Length == 22)
                     {
-                        info.Slot1.CardNumber = ByteArray.ToIA5String((byte[])data, 6, 14);
+                        info.Slot1.CardNumber = ByteArray.ToIA5String(data, 6, 14);
                     }
                     else if (data.Length > 0)
                     {
-                        info.Slot1.CardNumber = ByteArray.ToIA5String((byte[])data, 3, 14);
+                        info.Slot1.CardNumber = ByteArray.ToIA5String(data, 3, 14);
                     }
 
                     data = await connection.ExecuteVUCommand(VehicleUnitProtocol.ReadDataByIdentifier(ReadDataIdentifier.DriverNameSlot1), true);
                     if (data.Length > 0)
                     {
-                        info.Slot1.DriverSurname = ByteArray.ToString((byte[])data, 3, 36).Trim();
-                        info.Slot1.DriverFirstNames = ByteArray.ToString((byte[])data, 39, 36).Trim();
+                        info.Slot1.DriverSurname = ByteArray.ToString(data, 3, 36).Trim();
+                        info.Slot1.DriverFirstNames = ByteArray.ToString(data, 39, 36).Trim();
                     }
 
                 }
@@ -552,18 +551,18 @@ namespace Valnenix.digiDevice
                     data = await connection.ExecuteVUCommand(VehicleUnitProtocol.ReadDataByIdentifier(ReadDataIdentifier.DriverIdentificationSlot2), true);
                     if (data.Length == 22)
                     {
-                        info.Slot2.CardNumber = ByteArray.ToIA5String((byte[])data, 6, 14);
+                        info.Slot2.CardNumber = ByteArray.ToIA5String(data, 6, 14);
                     }
                     else if (data.Length > 0)
                     {
-                        info.Slot2.CardNumber = ByteArray.ToIA5String((byte[])data, 3, 14);
+                        info.Slot2.CardNumber = ByteArray.ToIA5String(data, 3, 14);
                     }
 
                     data = await connection.ExecuteVUCommand(VehicleUnitProtocol.ReadDataByIdentifier(ReadDataIdentifier.DriverNameSlot2), true);
                     if (data.Length > 0)
                     {
-                        info.Slot2.DriverSurname = ByteArray.ToString((byte[])data, 3, 36).Trim();
-                        info.Slot2.DriverFirstNames = ByteArray.ToString((byte[])data, 39, 36).Trim();
+                        info.Slot2.DriverSurname = ByteArray.ToString(data, 3, 36).Trim();
+                        info.Slot2.DriverFirstNames = ByteArray.ToString(data, 39, 36).Trim();
                     }
                 }
 

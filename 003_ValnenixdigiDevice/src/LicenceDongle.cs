@@ -335,9 +335,7 @@ namespace Valnenix.digiDevice
 
                 connection.ExecuteCommand(Protocol.AskAcknowledge());
 
-                LicenceDongle licenceDongle = new LicenceDongle(connection);
-
-                return licenceDongle;
+                return new LicenceDongle(connection);
             }
             catch
             {

@@ -31,8 +31,8 @@ namespace Valnenix.digiDevice
                 throw new ArgumentException("serialNumber must be numeric.", "serialNumber");
             }
 
-            int randomNumber = newSerialNumberInt % 1000 + 1;
-            PWD = Numeric.Encrypt(newSerialNumberInt, randomNumber);
+            int seed = newSerialNumberInt % 1000 + 1;
+            PWD = Numeric.Encrypt(newSerialNumberInt, seed);
 
             this.unlockCode = unlockCode;
         }
@@ -67,7 +67,7 @@ namespace Valnenix.digiDevice
                     .WithTlsOptions(o => { o.UseTls(); })
                     .Build();
 
-                var response = mqttClient.ConnectAsync(mqttClientOptions, CancellationToken.None).Result;
+                _ = mqttClient.ConnectAsync(mqttClientOptions, CancellationToken.None).Result;
 
                 mqttClient.ApplicationMessageReceivedAsync += mqttClient_ApplicationMessageReceived;
 
@@ -75,7 +75,7 @@ namespace Valnenix.digiDevice
                     .WithTopicFilter(f => { f.WithTopic($"{PWD}/{unlockCode}/CMD/IN"); })
                     .Build();
 
-                var respons = mqttClient.SubscribeAsync(subscribeOptions, CancellationToken.None).Result;
+                _ = mqttClient.SubscribeAsync(subscribeOptions, CancellationToken.None).Result;
 
                 return true;
             }
@@ -121,7 +121,7 @@ namespace Valnenix.digiDevice
                         .WithPayloadSegment(new ArraySegment<byte>(data))
                         .Build();
                     
-                    var response = mqttClient.PublishAsync(message, CancellationToken.None).Result;
+                    _ = mqttClient.PublishAsync(message, CancellationToken.None).Result;
                 }
                 catch (Exception ex)
                 {
