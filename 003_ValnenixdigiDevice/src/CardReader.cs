@@ -261,7 +261,7 @@ namespace Valnenix.digiDevice
 						delegate()
 						{
 							// Get Configurtion item 1
-							return connection.ExecuteCommand(Protocol.ConfigRead(1));
+							return connection.ExecuteCommand(Protocol.ConfigRead(Protocol.ConfigSections.DeviceIdentity));
 						});
 				}
 
@@ -313,7 +313,7 @@ namespace Valnenix.digiDevice
 					switch (Identity.DeviceType)
 					{
 						case DeviceTypes.digifob:
-							byte[] response = connection.ExecuteCommand(Protocol.ConfigRead(6));
+							byte[] response = connection.ExecuteCommand(Protocol.ConfigRead(Protocol.ConfigSections.LanguagesVersion));
 								languagesVersion = new System.FirmwareVersion(response);
 
 							break;
@@ -363,7 +363,7 @@ namespace Valnenix.digiDevice
 					DeviceTypes deviceType = Identity.DeviceType;
 
 					// Get Configuration item 2
-					byte[] response = connection.ExecuteCommand(Protocol.ConfigRead(2));
+					byte[] response = connection.ExecuteCommand(Protocol.ConfigRead(Protocol.ConfigSections.DeviceConfiguration));
 
 					// Configuration item 2 is parsed as a digifob configuration only for digifob
 					// readers.
@@ -378,7 +378,7 @@ namespace Valnenix.digiDevice
 			set
 			{
 				// Set Configuration item 2
-				connection.ExecuteCommand(Protocol.ConfigWrite(2, value.ToBytes()));
+				connection.ExecuteCommand(Protocol.ConfigWrite(Protocol.ConfigSections.DeviceConfiguration, value.ToBytes()));
 
 				deviceConfiguration = value;
 			}
@@ -432,7 +432,7 @@ namespace Valnenix.digiDevice
 				if (languages == null)
 				{
 					// Get Configurtion item 5
-					byte[] response = connection.ExecuteCommand(Protocol.ConfigRead(5));
+					byte[] response = connection.ExecuteCommand(Protocol.ConfigRead(Protocol.ConfigSections.DeviceLanguages));
 
 					// The languages object gets setLanguages so that changing languages writes
 					// configuration item 5 back to the reader.
@@ -446,7 +446,7 @@ namespace Valnenix.digiDevice
 		private void setLanguages(byte[] data)
 		{
 				// Set Configuration item 5
-				connection.ExecuteCommand(Protocol.ConfigWrite(5, data));
+				connection.ExecuteCommand(Protocol.ConfigWrite(Protocol.ConfigSections.DeviceLanguages, data));
 		}
 
 		/// <summary>
@@ -582,7 +582,7 @@ namespace Valnenix.digiDevice
 					UploadFileOriginalFileSystem(fs);
 
 					// Activate the languages by versions
-					connection.ExecuteCommand(Protocol.ConfigWrite(6, new byte[]{version, revision, 32}));
+					connection.ExecuteCommand(Protocol.ConfigWrite(Protocol.ConfigSections.LanguagesVersion, new byte[]{version, revision, 32}));
 
 					// Invalidate languages version number
 					languagesVersion = null;
@@ -808,7 +808,7 @@ namespace Valnenix.digiDevice
 			{
 				if (companyCardId == null)
 				{
-					byte[] response = connection.ExecuteCommand(Protocol.ConfigRead(124));
+					byte[] response = connection.ExecuteCommand(Protocol.ConfigRead(Protocol.ConfigSections.CompanyCardIdentification));
 					companyCardId = new CompanyCardId(response);
 				}
 
@@ -818,7 +818,7 @@ namespace Valnenix.digiDevice
 			{
 				// The reader is written before the cache is replaced, so a failed write leaves the
 				// old value.
-				connection.ExecuteCommand(Protocol.ConfigWrite(124, value.ToBytes()));
+				connection.ExecuteCommand(Protocol.ConfigWrite(Protocol.ConfigSections.CompanyCardIdentification, value.ToBytes()));
 				companyCardId = value;
 			}
 		}
@@ -832,7 +832,7 @@ namespace Valnenix.digiDevice
 			{
 				if (serverConfiguration == null)
 				{
-					byte[] response = connection.ExecuteCommand(Protocol.ConfigRead(64));
+					byte[] response = connection.ExecuteCommand(Protocol.ConfigRead(Protocol.ConfigSections.ServerConfiguration));
 					serverConfiguration = new ServerConfiguration(response);
 				}
 
@@ -842,7 +842,7 @@ namespace Valnenix.digiDevice
 			{
 				// Configuration item 64 is written before the cached server configuration is
 				// replaced.
-				connection.ExecuteCommand(Protocol.ConfigWrite(64, value.ToBytes()));
+				connection.ExecuteCommand(Protocol.ConfigWrite(Protocol.ConfigSections.ServerConfiguration, value.ToBytes()));
 				serverConfiguration = value;
 			}
 		}
@@ -856,7 +856,7 @@ namespace Valnenix.digiDevice
 			{
 				if (wifiConnection == null)
 				{
-					byte[] response = connection.ExecuteCommand(Protocol.ConfigRead(80));
+					byte[] response = connection.ExecuteCommand(Protocol.ConfigRead(Protocol.ConfigSections.Wifi));
 					wifiConnection = new WiFiConnection(response);
 				}
 
@@ -865,7 +865,7 @@ namespace Valnenix.digiDevice
 			set
 			{
 				// Configuration item 80 is written before the cached Wi-Fi settings are replaced.
-				connection.ExecuteCommand(Protocol.ConfigWrite(80, value.ToBytes()));
+				connection.ExecuteCommand(Protocol.ConfigWrite(Protocol.ConfigSections.Wifi, value.ToBytes()));
 				wifiConnection = value;
 			}
 		}

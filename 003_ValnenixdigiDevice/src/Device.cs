@@ -179,7 +179,7 @@ namespace Valnenix.digiDevice
 						delegate
 						{
 							// Device identification
-							return connection.ExecuteCommand(Protocol.ConfigRead(1));
+							return connection.ExecuteCommand(Protocol.ConfigRead(Protocol.ConfigSections.DeviceIdentity));
 						}));
 				}
 				return identity;
@@ -226,7 +226,7 @@ namespace Valnenix.digiDevice
 						case DeviceTypes.iTrack:
 							return null; // Not supported
 						case DeviceTypes.digifob:
-							byte[] response = connection.ExecuteCommand(Protocol.ConfigRead(6));
+							byte[] response = connection.ExecuteCommand(Protocol.ConfigRead(Protocol.ConfigSections.LanguagesVersion));
 							languagesVersion = new FirmwareVersion(response);
 							break;
 						default:
@@ -998,7 +998,7 @@ namespace Valnenix.digiDevice
 			{
 				if (IsFeatureSupported(Feature.HasFileSystem))
 					DeleteAllFiles();
-				ConfigWrite(255, new byte[1]);
+				ConfigWrite(Protocol.ConfigSections.FactoryReset, new byte[1]);
 				try
 				{
 					byte[] deviceStatus = this.DeviceStatus;
@@ -1025,7 +1025,7 @@ namespace Valnenix.digiDevice
 			get
 			{
 				DeviceTypes deviceType = Identity.DeviceType;
-				byte[] deviceConfiguration = connection.ExecuteCommand(Protocol.ConfigRead(2));
+				byte[] deviceConfiguration = connection.ExecuteCommand(Protocol.ConfigRead(Protocol.ConfigSections.DeviceConfiguration));
 				switch (deviceType)
 				{
 					case DeviceTypes.digifobpro:
@@ -1084,7 +1084,7 @@ namespace Valnenix.digiDevice
 			}
 			set
 			{
-				ConfigWrite(2, value.ToBytes());
+				ConfigWrite(Protocol.ConfigSections.DeviceConfiguration, value.ToBytes());
 				this.deviceConfiguration = value;
 			}
 		}
@@ -1099,11 +1099,11 @@ namespace Valnenix.digiDevice
 		{
 			get
 			{
-				return connection.ExecuteCommand(Protocol.ConfigRead(3, 0x00));
+				return connection.ExecuteCommand(Protocol.ConfigRead(Protocol.ConfigSections.DeviceStatus, 0x00));
 			}
 			set
 			{
-				ConfigWrite(3, value);
+				ConfigWrite(Protocol.ConfigSections.DeviceStatus, value);
 			}
 		}
 
@@ -1125,10 +1125,10 @@ namespace Valnenix.digiDevice
 						new WiFiAccessPointsReplace(
 						delegate(byte position, WiFiConnection wifi, LANConnection lan, ServerConfiguration server, ProxyServer proxy)
 						{
-							ConfigWrite(116, position, wifi.ToBytes());
-							ConfigWrite(114, position, lan.ToBytes());
-							ConfigWrite(113, position, server.ToBytes());
-							ConfigWrite(115, position, proxy.ToBytes());
+							ConfigWrite(Protocol.IndexedSections.WiFi, position, wifi.ToBytes());
+							ConfigWrite(Protocol.IndexedSections.LAN, position, lan.ToBytes());
+							ConfigWrite(Protocol.IndexedSections.Server, position, server.ToBytes());
+							ConfigWrite(Protocol.IndexedSections.Proxy, position, proxy.ToBytes());
 						}
 						),
 						new WiFiAccessPointsClear(
@@ -1138,20 +1138,20 @@ namespace Valnenix.digiDevice
 							// 116. The LAN, server and proxy sections are left as they are.
 							for (byte position = 0; position < 10; position++)
 							{
-								ConfigWrite(116, position, new WiFiConnection().ToBytes());
+								ConfigWrite(Protocol.IndexedSections.WiFi, position, new WiFiConnection().ToBytes());
 							}
 						}),
 						new WiFiAccessPointsInsertAt(
 						delegate(byte position)
 						{
-							WiFiConnection wifi = new WiFiConnection(connection.ExecuteCommand(Protocol.ConfigRead(116, position)));
+							WiFiConnection wifi = new WiFiConnection(connection.ExecuteCommand(Protocol.ConfigRead(Protocol.IndexedSections.WiFi, position)));
 							// The related sections are read only for a valid WiFi entry. Otherwise
 							// empty defaults are inserted.
 							if (wifiAccessPoints.IsValid(wifi))
 							{
-								LANConnection lan = new LANConnection(connection.ExecuteCommand(Protocol.ConfigRead(114, position)));
-								ServerConfiguration server = new ServerConfiguration(connection.ExecuteCommand(Protocol.ConfigRead(113, position)));
-								ProxyServer proxy = new ProxyServer(connection.ExecuteCommand(Protocol.ConfigRead(115, position)));
+								LANConnection lan = new LANConnection(connection.ExecuteCommand(Protocol.ConfigRead(Protocol.IndexedSections.LAN, position)));
+								ServerConfiguration server = new ServerConfiguration(connection.ExecuteCommand(Protocol.ConfigRead(Protocol.IndexedSections.Server, position)));
+								ProxyServer proxy = new ProxyServer(connection.ExecuteCommand(Protocol.ConfigRead(Protocol.IndexedSections.Proxy, position)));
 								wifiAccessPoints.InsertAt(position, wifi, lan, server, proxy);
 							}
 							else
@@ -1170,14 +1170,14 @@ namespace Valnenix.digiDevice
 			{
 				if (wifiAccessPoint == null)
 				{
-					byte[] wiFi = connection.ExecuteCommand(Protocol.ConfigRead(81));
+					byte[] wiFi = connection.ExecuteCommand(Protocol.ConfigRead(Protocol.ConfigSections.WiFiAccessPoint));
 					wifiAccessPoint = new WiFiAccessPoint(wiFi);
 				}
 				return wifiAccessPoint;
 			}
 			set
 			{
-				ConfigWrite(81, value.ToBytes());
+				ConfigWrite(Protocol.ConfigSections.WiFiAccessPoint, value.ToBytes());
 				wifiAccessPoint = value;
 			}
 		}
@@ -1190,14 +1190,14 @@ namespace Valnenix.digiDevice
 			{
 				if (lanConnection == null)
 				{
-					byte[] lan = connection.ExecuteCommand(Protocol.ConfigRead(65));
+					byte[] lan = connection.ExecuteCommand(Protocol.ConfigRead(Protocol.ConfigSections.LANConnection));
 					lanConnection = new LANConnection(lan);
 				}
 				return lanConnection;
 			}
 			set
 			{
-				ConfigWrite(65, value.ToBytes());
+				ConfigWrite(Protocol.ConfigSections.LANConnection, value.ToBytes());
 				lanConnection = value;
 			}
 		}
@@ -1265,7 +1265,7 @@ namespace Valnenix.digiDevice
 
 		public MobileNetworkInfo MobileNetworkInfo()
 		{
-			byte[] version = connection.ExecuteCommand(Protocol.ConfigRead(112));
+			byte[] version = connection.ExecuteCommand(Protocol.ConfigRead(Protocol.ConfigSections.MobileNetworkInfo));
 			byte[] connectedNetwork = new byte[0];
 			try
 			{
@@ -1295,14 +1295,14 @@ namespace Valnenix.digiDevice
 			{
 				if (proxyServer == null)
 				{
-					byte[] proxy = connection.ExecuteCommand(Protocol.ConfigRead(79));
+					byte[] proxy = connection.ExecuteCommand(Protocol.ConfigRead(Protocol.ConfigSections.ProxyServer));
 					proxyServer = new ProxyServer(proxy);
 				}
 				return proxyServer;
 			}
 			set
 			{
-				ConfigWrite(79, value.ToBytes());
+				ConfigWrite(Protocol.ConfigSections.ProxyServer, value.ToBytes());
 				proxyServer = value;
 			}
 		}
@@ -1315,14 +1315,14 @@ namespace Valnenix.digiDevice
 			{
 				if (serverConfiguration == null)
 				{
-					byte[] server = connection.ExecuteCommand(Protocol.ConfigRead(64));
+					byte[] server = connection.ExecuteCommand(Protocol.ConfigRead(Protocol.ConfigSections.ServerConfiguration));
 					serverConfiguration = new ServerConfiguration(server);
 				}
 				return serverConfiguration;
 			}
 			set
 			{
-				ConfigWrite(64, value.ToBytes());
+				ConfigWrite(Protocol.ConfigSections.ServerConfiguration, value.ToBytes());
 				serverConfiguration = value;
 			}
 		}
@@ -1336,14 +1336,14 @@ namespace Valnenix.digiDevice
 					// This reads and writes section 64, the same section as ServerConfiguration,
 					// but it is cached separately, so one cache can go stale after a write through
 					// the other.
-					byte[] server = connection.ExecuteCommand(Protocol.ConfigRead(64));
+					byte[] server = connection.ExecuteCommand(Protocol.ConfigRead(Protocol.ConfigSections.ServerConfiguration));
 					fileForwardingServer = new ServerConfiguration(server);
 				}
 				return fileForwardingServer;
 			}
 			set
 			{
-				ConfigWrite(64, value.ToBytes());
+				ConfigWrite(Protocol.ConfigSections.ServerConfiguration, value.ToBytes());
 				fileForwardingServer = value;
 			}
 		}
@@ -1356,14 +1356,14 @@ namespace Valnenix.digiDevice
 			{
 				if (wifiConnection == null)
 				{
-					byte[] wifi = connection.ExecuteCommand(Protocol.ConfigRead(80));
+					byte[] wifi = connection.ExecuteCommand(Protocol.ConfigRead(Protocol.ConfigSections.Wifi));
 					wifiConnection = new WiFiConnection(wifi);
 				}
 				return wifiConnection;
 			}
 			set
 			{
-				ConfigWrite(80, value.ToBytes());
+				ConfigWrite(Protocol.ConfigSections.Wifi, value.ToBytes());
 				wifiConnection = value;
 			}
 		}
@@ -1379,7 +1379,7 @@ namespace Valnenix.digiDevice
 					// setter pads to 16 entries with 194 zero bytes.
 					for (byte i = 0; i < 16; i++)
 					{
-						WiFiConnection wifi = new WiFiConnection(connection.ExecuteCommand(Protocol.ConfigRead(116, i)));
+						WiFiConnection wifi = new WiFiConnection(connection.ExecuteCommand(Protocol.ConfigRead(Protocol.IndexedSections.WiFi, i)));
 						if (string.IsNullOrEmpty(wifi.SSID)) break;
 						wifiConnections.Add(wifi);
 					}
@@ -1391,11 +1391,11 @@ namespace Valnenix.digiDevice
 				byte i = 0;
 				foreach (WiFiConnection wifi in value)
 				{
-					ConfigWrite(116, i, wifi.ToBytes());
+					ConfigWrite(Protocol.IndexedSections.WiFi, i, wifi.ToBytes());
 					i++;
 				}
 				for (; i < 16; i++)
-					ConfigWrite(116, i, new byte[194]);
+					ConfigWrite(Protocol.IndexedSections.WiFi, i, new byte[194]);
 				wifiConnections = value;
 			}
 		}
@@ -1408,11 +1408,11 @@ namespace Valnenix.digiDevice
 			{
 				if (fileForwarding == null)
 				{
-					byte[] config = connection.ExecuteCommand(Protocol.ConfigRead(32));
+					byte[] config = connection.ExecuteCommand(Protocol.ConfigRead(Protocol.ConfigSections.FileForwarding));
 					fileForwarding = new FileForwarding(config);
 					for (byte i = 0; i < fileForwarding.FileForwardingParameters.Length; i++)
 					{
-						config = connection.ExecuteCommand(Protocol.ConfigRead(33, i));
+						config = connection.ExecuteCommand(Protocol.ConfigRead(Protocol.ConfigSections.FileForwardingParamValues, i));
 						fileForwarding.FileForwardingParameters[i].Value = ByteArray.ToIA5String(config);
 					}
 				}
@@ -1420,14 +1420,14 @@ namespace Valnenix.digiDevice
 			}
 			set
 			{
-				ConfigWrite(32, value.ToBytes());
+				ConfigWrite(Protocol.ConfigSections.FileForwarding, value.ToBytes());
 				for (byte i = 0; i < value.FileForwardingParameters.Length; i++)
 				{
 					// Each parameter is written into a 128-byte zero-filled block in section 33,
 					// one block per parameter index.
 					ByteArray data = new ByteArray(128);
 					data.SetRange(0, ByteArray.FromIA5String(value.FileForwardingParameters[i].Value));
-					ConfigWrite(33, i, data.ToBytes());
+					ConfigWrite(Protocol.ConfigSections.FileForwardingParamValues, i, data.ToBytes());
 				}
 				fileForwarding = value;
 			}
@@ -1480,23 +1480,23 @@ namespace Valnenix.digiDevice
 				{
 					vuDownloadOptions = new VUDownloadOptions();
 
-					byte[] config = connection.ExecuteCommand(Protocol.ConfigRead(16));
+					byte[] config = connection.ExecuteCommand(Protocol.ConfigRead(Protocol.ConfigSections.VULatest));
 					vuDownloadOptions.LatestBytes = config;
 
-					config = connection.ExecuteCommand(Protocol.ConfigRead(17));
+					config = connection.ExecuteCommand(Protocol.ConfigRead(Protocol.ConfigSections.VUAll));
 					vuDownloadOptions.AllBytes = config;
 
-					config = connection.ExecuteCommand(Protocol.ConfigRead(18));
+					config = connection.ExecuteCommand(Protocol.ConfigRead(Protocol.ConfigSections.VUCustom));
 					vuDownloadOptions.CustomBytes = config;
 
-					config = connection.ExecuteCommand(Protocol.ConfigRead(19));
+					config = connection.ExecuteCommand(Protocol.ConfigRead(Protocol.ConfigSections.VUSpecial));
 					vuDownloadOptions.Special = config;
 
 					// Section 20 is read and written only where the date-range feature is
 					// supported, so the getter and setter stay in step.
 					if (IsFeatureSupported(Feature.VUDownloadDateRange))
 					{
-						config = connection.ExecuteCommand(Protocol.ConfigRead(20));
+						config = connection.ExecuteCommand(Protocol.ConfigRead(Protocol.ConfigSections.VUDownloadDateRange));
 						vuDownloadOptions.DownloadDateRangeBytes = config;
 					}
 				}
@@ -1504,13 +1504,13 @@ namespace Valnenix.digiDevice
 			}
 			set
 			{
-				ConfigWrite(16, value.LatestBytes);
-				ConfigWrite(17, value.AllBytes);
-				ConfigWrite(18, value.CustomBytes);
-				ConfigWrite(19, value.Special);
+				ConfigWrite(Protocol.ConfigSections.VULatest, value.LatestBytes);
+				ConfigWrite(Protocol.ConfigSections.VUAll, value.AllBytes);
+				ConfigWrite(Protocol.ConfigSections.VUCustom, value.CustomBytes);
+				ConfigWrite(Protocol.ConfigSections.VUSpecial, value.Special);
 				if (IsFeatureSupported(Feature.VUDownloadDateRange))
 				{
-					ConfigWrite(20, value.DownloadDateRangeBytes);
+					ConfigWrite(Protocol.ConfigSections.VUDownloadDateRange, value.DownloadDateRangeBytes);
 				}
 				vuDownloadOptions = value;
 			}

@@ -300,7 +300,7 @@ namespace Valnenix.digiDevice
                 await connection.Send(new byte[] { 0x2B, 0x2B, 0x2B }); // Escape to command mode
                 Thread.Sleep(500);
                 await connection.ExecuteCommand(Protocol.AskAcknowledge());     // GA
-                var data = await connection.ExecuteCommand(Protocol.ConfigRead(0x01)); // GA.1
+                var data = await connection.ExecuteCommand(Protocol.ConfigRead(Protocol.ConfigSections.DeviceIdentity)); // GA.1
                 // Identity must be set before any call to BluetoothPIN, which reads its
                 // SerialNumber.
                 Identity = new DeviceIdentity(data);
