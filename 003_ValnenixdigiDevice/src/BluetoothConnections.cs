@@ -54,7 +54,7 @@ namespace Valnenix.digiDevice
 		public async Task<byte[]> ExecuteCommand(byte[] frame)
 		{
 			await Send(frame);
-			return ConnectionBase.ParseReply(await ReadFrame(Protocol.PacketBytePosition.Data, header => header[2] << 8 | header[3]), () => { });
+			return ConnectionBase.ParseReply(await ReadFrame(Protocol.PacketBytePosition.Data, header => header[Protocol.PacketBytePosition.Length] << 8 | header[Protocol.PacketBytePosition.Length + 1]), () => { });
 		}
 
 		/// <summary>

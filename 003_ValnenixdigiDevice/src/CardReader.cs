@@ -18,7 +18,7 @@ namespace Valnenix.digiDevice
 		private System.FirmwareVersion languagesVersion;
 		private DeviceConfiguration deviceConfiguration;
 		private CardReaderLanguages languages;
-		private FileSystem fileSystem = 0;
+		private FileSystem fileSystem = FileSystem.Unknown;
 		private CompanyCardId companyCardId;
 		private Valnenix.digiDevice.ServerConfiguration serverConfiguration;
 		private Valnenix.digiDevice.WiFiConnection wifiConnection;
@@ -471,7 +471,7 @@ namespace Valnenix.digiDevice
 			{
 				// Zero means not yet probed; the probe runs once and its result is cached for the
 				// life of this object.
-				if (fileSystem == 0)
+				if (fileSystem == FileSystem.Unknown)
 				{
 					try
 					{

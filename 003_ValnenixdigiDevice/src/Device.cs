@@ -302,9 +302,9 @@ namespace Valnenix.digiDevice
 				case FileSystem.Original:
 					byte[] fileInfo = connection.ExecuteCommand(Protocol.OriginalFileInfo((byte)fileID));
 					byte fileStatus = fileInfo[0];
-					// A file is restored only when the low nibble of its status byte is 14. Any
-					// other value is rejected as an unrecognised firmware file.
-					if ((fileStatus & 0x0f) == 14)
+					// A file is restored only when the low nibble of its status byte gives an
+					// upgrade firmware. Any other value is rejected as an unrecognised firmware file.
+					if ((Files.Types)(fileStatus & 0x0f) == Files.Types.UpgradeFirmware)
 					{
 						connection.RequestTimeout = 5;
 						connection.ExecuteCommand(Protocol.Restore((byte)fileID));
@@ -635,13 +635,13 @@ namespace Valnenix.digiDevice
 					// An analysis is read from page 128 onwards. Byte 3 of the first page gives
 					// the count of 128-byte units, less one, so a value of 3 means (3 + 1) * 128 =
 					// 512 bytes.
-					byte[] value = connection.ExecuteCommand(Protocol.OriginalFileRead((byte)file.FileID, 128));
+					byte[] value = connection.ExecuteCommand(Protocol.OriginalFileRead((byte)file.FileID, Protocol.Memory.AnalysisFilePageOffset));
 					int total = (value[3] + 1) * 128;
 					int totalSeconds = 0;
 					int totalBytes = (total - 1) / 256 + 1;
 					OnProgress(new FileProgressEventArgs(totalSeconds, totalBytes, 0));
 					ByteArray output = new ByteArray(0);
-					int n = 128;
+					int n = Protocol.Memory.AnalysisFilePageOffset;
 					while (true)
 					{
 						// The first page was already fetched to learn the total, so it is appended
@@ -649,7 +649,7 @@ namespace Valnenix.digiDevice
 						// does not need.
 						output.Append(value, Math.Min(256, total - output.Length));
 						n++;
-						OnProgress(new FileProgressEventArgs(totalSeconds, totalBytes, n - 128));
+						OnProgress(new FileProgressEventArgs(totalSeconds, totalBytes, n - Protocol.Memory.AnalysisFilePageOffset));
 						if (output.Length >= total)
 							break;
 						value = connection.ExecuteCommand(Protocol.OriginalFileRead((byte)file.FileID, (byte)n));
@@ -728,9 +728,9 @@ namespace Valnenix.digiDevice
 					available = FreeBlocks();
 					// A file may take at most 127 units of 64 KiB (256 * 256) and no more units
 					// than are free. Example: 200000 bytes needs ceil(3.05) = 4 units.
-					if (Math.Ceiling(1.0m * file.Length / (256 * 256)) > 127)
+					if (Math.Ceiling(1.0m * file.Length / Protocol.Memory.BlockSize) > Protocol.Memory.MaxBlocksPerFile)
 						throw new FileSizeExceededException();
-					else if (Math.Ceiling(1.0m * file.Length / (256 * 256)) > available)
+					else if (Math.Ceiling(1.0m * file.Length / Protocol.Memory.BlockSize) > available)
 						throw new MemoryFullException(available, file.Length);
 					return UploadFileSDFileSystem(filename, type, header);
 
@@ -782,9 +782,9 @@ namespace Valnenix.digiDevice
 					length -= 64;
 					s.Position = 64;
 				}
-				if (Math.Ceiling(1.0m * length / (256 * 256)) > 127)
+				if (Math.Ceiling(1.0m * length / Protocol.Memory.BlockSize) > Protocol.Memory.MaxBlocksPerFile)
 					throw new FileSizeExceededException();
-				else if (Math.Ceiling(1.0m * length / (256 * 256)) > available)
+				else if (Math.Ceiling(1.0m * length / Protocol.Memory.BlockSize) > available)
 					throw new MemoryFullException(available, length);
 				connection.RequestTimeout = 10;
 				// The device answers the create command with the block numbers it allocated. The

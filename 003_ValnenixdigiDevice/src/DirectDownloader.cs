@@ -264,7 +264,7 @@ namespace Valnenix.digiDevice
             // Activities holds a day count or one of the selectors 252, 253 or 255, and 0 means no
             // activities. The overview is added first because the activity period is computed from
             // it.
-            if (options.Activities != 0) { treps.Add(0x02); }
+            if (options.Activities != (byte)DownloadOptions.ActivitiesOptions.Off) { treps.Add(0x02); }
             if (options.EventsFaults) { treps.Add(0x03); }
             if (options.DetailedSpeed) { treps.Add(0x04); }
             if (options.TechnicalData) { treps.Add(0x05); }
@@ -1071,15 +1071,15 @@ namespace Valnenix.digiDevice
             {
                 // 255, 253 and 252 are reserved selectors, so a plain day count must stay below
                 // 252.
-                case 255:   // Entire downloadable period
+                case (byte)DownloadOptions.ActivitiesOptions.All:   // Entire downloadable period
                     activityStartDate = period.minDownloadableTime;
                     activityEndDate = period.maxDownloadableTime;
                     break;
-                case 252:   // Date range
+                case (byte)DownloadOptions.ActivitiesOptions.DateRange:   // Date range
                     activityStartDate = TimeReal.Last(period.minDownloadableTime, options.StartDate);
                     activityEndDate = TimeReal.First(period.maxDownloadableTime, options.EndDate);
                     break;
-                case 253:   // From last download
+                case (byte)DownloadOptions.ActivitiesOptions.SinceLast:   // From last download
                     TimeReal downloadingTime;
                     var lastdownload_g2 = (VUDownloadActivityData_G2)vu.GetDataModel("7631", RecordType.VuDownloadActivityData, 0);    // G2
                     if (lastdownload_g2 == null)
