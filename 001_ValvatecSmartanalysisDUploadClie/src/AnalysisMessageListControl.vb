@@ -5,7 +5,7 @@ Public Class AnalysisMessageListControl
     Private _Messages As AnalysisMessage()
     Private _FromDate As Nullable(Of DateTime)
     Private _ToDate As Nullable(Of DateTime)
-    Private _ToDate_CalendarCombo As Nullable(Of DateTime)
+    Private _highlightDate As Nullable(Of DateTime)
 
     ''' <summary>
     ''' Setting this does not rebind the grid; call RefreshMessages or one of the date setters
@@ -31,7 +31,7 @@ Public Class AnalysisMessageListControl
     End Sub
 
     Public Sub SetHighlightDate(ByVal value As Nullable(Of DateTime))
-        _ToDate_CalendarCombo = value
+        _highlightDate = value
         ReBindData_Calenderchanged()
     End Sub
 
@@ -90,13 +90,13 @@ Public Class AnalysisMessageListControl
     ''' </summary>
     Private Sub ReBindData_Calenderchanged()
         If Me.InvokeRequired = False Then
-            If _ToDate_CalendarCombo.HasValue Then
+            If _highlightDate.HasValue Then
                 Dim analysisMsg As AnalysisMessage = Nothing
                 For Each gridExRow As Janus.Windows.GridEX.GridEXRow In MessageGrid.GetDataRows()
                     analysisMsg = TryCast(gridExRow.DataRow, AnalysisMessage)
                     If analysisMsg IsNot Nothing Then
-                        If analysisMsg.MessageDateTime.HasValue AndAlso _ToDate_CalendarCombo.HasValue Then
-                            If analysisMsg.MessageDateTime.Value.Date.Equals(_ToDate_CalendarCombo.Value.Date) Then
+                        If analysisMsg.MessageDateTime.HasValue AndAlso _highlightDate.HasValue Then
+                            If analysisMsg.MessageDateTime.Value.Date.Equals(_highlightDate.Value.Date) Then
                                 gridExRow.RowStyle = MessageGrid.FormatStyles(1)
                                 Continue For
                             End If

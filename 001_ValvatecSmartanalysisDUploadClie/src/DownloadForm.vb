@@ -15,7 +15,7 @@ Friend Class DownloadForm
     ''' Holds the last window state that was not Minimized. Insert, error and completion handlers
     ''' restore it, so a minimized window comes back at its earlier normal or maximized size.
     ''' </summary>
-    Private mPreviousWindowSize As FormWindowState
+    Private mPreviousWindowState As FormWindowState
 
 
 #Region "Construcors"
@@ -25,7 +25,7 @@ Friend Class DownloadForm
         InitializeComponent()
         mController = pController
 
-        mPreviousWindowSize = Me.WindowState
+        mPreviousWindowState = Me.WindowState
     End Sub
 
 #End Region
@@ -38,7 +38,7 @@ Friend Class DownloadForm
 
     Friend ReadOnly Property PreviousWindowState() As FormWindowState
         Get
-            Return mPreviousWindowSize
+            Return mPreviousWindowState
         End Get
     End Property
     Friend ReadOnly Property IsClosing() As Boolean
@@ -50,7 +50,7 @@ Friend Class DownloadForm
 
 #Region "Public methods"
 
-    Private Sub uiChkSelectDuties_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _uiBtnSelectShifts.CheckedChanged
+    Private Sub _uiBtnSelectShifts_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _uiBtnSelectShifts.CheckedChanged
         ' AgencyDriverSettingsChanged sets this button's Checked state, which raises this handler
         ' again. The comparison stops an unchanged value from being written back to the
         ' controller.
@@ -61,7 +61,7 @@ Friend Class DownloadForm
 
     Private Sub uiBtnCheckDevices_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Me.Cursor = Cursors.WaitCursor
-        mController.CheckRemovableDevices2()
+        mController.CheckRemovableDevices()
         Me.Cursor = Cursors.Default
 
     End Sub
@@ -70,7 +70,7 @@ Friend Class DownloadForm
         mController.OpenDriverCard()
     End Sub
 
-    Private Sub uiChkDoInstantCheck_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _uiBtnPreShiftCheck.CheckedChanged
+    Private Sub _uiBtnPreShiftCheck_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _uiBtnPreShiftCheck.CheckedChanged
         ' Only passes the value to the controller when it differs from the stored setting, so an
         ' unchanged value is never written again.
         If mController.GetMandatorySelectShifts() <> Me._uiBtnPreShiftCheck.Checked Then
@@ -78,14 +78,14 @@ Friend Class DownloadForm
         End If
     End Sub
 
-    Private Sub DownloadMonitorForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub DownloadForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' In demo mode the demo word is added to the designer title through the format resource.
         If (UploadClientApp.Controller.IsDemoMode()) Then
             Me.Text = String.Format(My.Resources.TEXT_FORMAT_WINDOW_DEMO, Me.Text, Library.Properties.Resources.WORD_DEMO)
         End If
 
-        If mController.GetMessages2() IsNot Nothing Then
-            Me._uiMessageSummaryControl.Messages = mController.GetMessages2()
+        If mController.GetMessages() IsNot Nothing Then
+            Me._uiMessageSummaryControl.Messages = mController.GetMessages()
         End If
         ' Sets the initial card and VU headings from the devices' current state. Without this, the
         ' panels would keep their designer text until the first monitoring change event.
@@ -95,15 +95,15 @@ Friend Class DownloadForm
         uiBtnOpenFile.Visible = mController.GetOpenDigitalFiles()
     End Sub
 
-    Private Sub DownloadMonitorForm_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub DownloadForm_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         ' Store the previous Window State if it is not minimized
         If WindowState <> FormWindowState.Minimized Then
-            mPreviousWindowSize = WindowState
+            mPreviousWindowState = WindowState
         End If
 
     End Sub
 
-    Private Sub DownloadMonitorForm_Closing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub DownloadForm_Closing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' mIsClosing makes any later FormClosing skip the prompt once the user has confirmed. It
         ' is reset only when the user cancels, so the next close attempt asks again.
         If mIsClosing = False Then
@@ -224,7 +224,7 @@ Friend Class DownloadForm
             Me.Cursor = Cursors.Default
 
             ' Restore Screen if it was minimized
-            Me.WindowState = mPreviousWindowSize
+            Me.WindowState = mPreviousWindowState
 
             HideProgressBar()
             uiBtnOpenFile.Enabled = True
@@ -260,14 +260,14 @@ Friend Class DownloadForm
         ' so a running timer would tick again and stack more dialogs on top.
         Me._messageTimer.Stop()
         'Check if there are any mandatory messages
-        If mController.GetMessages2() IsNot Nothing Then
-            If mController.GetMessages2().Where(Function(message) message.IsMandatory).Count > 0 Then
+        If mController.GetMessages() IsNot Nothing Then
+            If mController.GetMessages().Where(Function(message) message.IsMandatory).Count > 0 Then
 
                 ' Display the mandatory messages
                 Dim messageViewForm As New MessagesForm()
 
                 Dim mandatoryMessages As New List(Of MessageInfo)
-                For Each info As MessageInfo In mController.GetMessages2()
+                For Each info As MessageInfo In mController.GetMessages()
                     If info.IsMandatory Then
                         mandatoryMessages.Add(info)
                     End If
@@ -285,7 +285,7 @@ Friend Class DownloadForm
     End Sub
 
     Public Sub RefreshMessages()
-        Me._uiMessageSummaryControl.Messages = mController.GetMessages2()
+        Me._uiMessageSummaryControl.Messages = mController.GetMessages()
         Me._uiMessageSummaryControl.RefreshMessages()
     End Sub
 
@@ -321,7 +321,7 @@ Friend Class DownloadForm
         If Not Me.InvokeRequired Then
 
             '' Maximize download Screen if it was minimized before
-            Me.WindowState = mPreviousWindowSize
+            Me.WindowState = mPreviousWindowState
 
             ' Display Card Download Screen
             Me._uiMainNavigator.SelectedTab = Me._uiNavigatorCardDownloadPage
@@ -374,7 +374,7 @@ Friend Class DownloadForm
                           Me.Cursor = Cursors.Default
 
                           ' Ensure window is not minimized and is put back to previous size
-                          Me.WindowState = mPreviousWindowSize
+                          Me.WindowState = mPreviousWindowState
 
                           ' Display Card Download Screen
                           Me._uiMainNavigator.SelectedTab = Me._uiNavigatorCardDownloadPage
@@ -454,7 +454,7 @@ Friend Class DownloadForm
             Me.Cursor = Cursors.Default
 
             ' Ensure window is not minimized and is put back to previous size
-            Me.WindowState = mPreviousWindowSize
+            Me.WindowState = mPreviousWindowState
 
             ' Display VU Download Screen
             Me._uiMainNavigator.SelectedTab = Me._uiNavigatorVuDownloadPage
@@ -476,7 +476,7 @@ Friend Class DownloadForm
             Me.Cursor = Cursors.WaitCursor
 
             ' Ensure window is not minimized and is put back to previous size
-            Me.WindowState = mPreviousWindowSize
+            Me.WindowState = mPreviousWindowState
 
             ' Display VU Download Screen
             Me._uiMainNavigator.SelectedTab = Me._uiNavigatorVuDownloadPage

@@ -56,7 +56,7 @@ Partial Class DriverCardDownloadForm
 
 #Region "Init CallBacks"
 
-  Private Sub PreShiftCheckForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+  Private Sub DriverCardDownloadForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
     mUploadQueued = False
 
     ' Tabs are hidden, so the page changes only through the Back and Download buttons.

@@ -16,5 +16,5 @@ Partial Class DriverCardSummaryControl
     Private Const COL_TOTALAVAILABILITYTIME As String = NameOf([ReadOnly].DailyRecord.TotalUnknownMinutes)
     Private Const COL_TOTALNONRESTTIME As String = "TotalNonRestMinutes"
     Private Const COL_TOTALACTIVITYTIME As String = "TotalActivityMinutes"
-    Private Const LAYOUT_DAILYRECORDS As String = "DriverShifts"
+    Private Const LAYOUT_DRIVERSHIFTS As String = "DriverShifts"
 End Class

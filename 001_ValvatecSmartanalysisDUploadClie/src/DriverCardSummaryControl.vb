@@ -313,7 +313,7 @@ Public Class DriverCardSummaryControl
     ''' Runs on the control's Load event. Both assignments happen with events enabled, so they go
     ''' through OnCriteriaChanged. With no DownloadInfo that ends in the insert card prompt.
     ''' </summary>
-    Private Sub uiButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub DriverCardSummaryControl_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         uiDateDrivingDate.Value = Date.Now.AddDays(-7)
         uiComboBoxDisplayPeriod.SelectedIndex = 0
     End Sub
@@ -618,11 +618,11 @@ Public Class DriverCardSummaryControl
 
     ' Convert from our layout names to the selected item Id's used by the DisplayDataTypeComboxBax.
     Private Function DisplayDataTypeStringToId(ByVal displayDataType As String) As Integer
-        ' "Detailed" gives 1, the key in LAYOUT_DAILYRECORDS gives 3, and any other key gives 2.
+        ' "Detailed" gives 1, the key in LAYOUT_DRIVERSHIFTS gives 3, and any other key gives 2.
         Select Case displayDataType
             Case "Detailed"
                 Return 1
-            Case LAYOUT_DAILYRECORDS
+            Case LAYOUT_DRIVERSHIFTS
                 Return 3
             Case Else
                 Return 2

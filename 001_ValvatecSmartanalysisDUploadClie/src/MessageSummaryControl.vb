@@ -11,12 +11,12 @@ Public Class MessageSummaryControl
 
     Private Sub MessageSummaryControl_Load(sender As Object, e As EventArgs) Handles Me.Load
         If Messages IsNot Nothing Then
-            MessageBindingSource.DataSource = UploadClientApp.Controller.GetMessages2()
+            MessageBindingSource.DataSource = UploadClientApp.Controller.GetMessages()
         End If
     End Sub
 
     Public Sub RefreshMessages()
-        MessageBindingSource.DataSource = UploadClientApp.Controller.GetMessages2()
+        MessageBindingSource.DataSource = UploadClientApp.Controller.GetMessages()
 
         MessageGrid.Refresh()
         ' Row 0 is selected only when rows exist.
@@ -56,7 +56,7 @@ Public Class MessageSummaryControl
             End If
 
 
-            _currentMessageForm.Messages = UploadClientApp.Controller.GetMessages2()
+            _currentMessageForm.Messages = UploadClientApp.Controller.GetMessages()
             _currentMessageForm.SelectedMessage = CType(e.Row.DataRow, MessageInfo)
             _currentMessageForm.ShowDialog()
 

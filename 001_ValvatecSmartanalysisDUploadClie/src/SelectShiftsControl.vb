@@ -45,7 +45,7 @@ Public Class SelectShiftsControl
     Private mblnInitializing As Boolean = False
     Private mDriverCardDownloadInfo As DriverCardDownloadInfo
 
-    Private mLastSelectedDate As Date = Date.MinValue
+    Private mLastLoadedDate As Date = Date.MinValue
 #End Region
 
 #Region "Private Methods"
@@ -159,7 +159,7 @@ Public Class SelectShiftsControl
 
     Private Sub _FillLabel()
         If (Me.InvokeRequired = False) Then
-            uiHeaderGroup3.ValuesPrimary.Description = String.Format(Valvatec.SmartanalysisD.UploadClient.Library.Properties.Resources.LBL_NUMBER_OF_SELECTED_SHIFTS, _NumberofSelectedDays())
+            uiHeaderGroup3.ValuesPrimary.Description = String.Format(Valvatec.SmartanalysisD.UploadClient.Library.Properties.Resources.LBL_NUMBER_OF_SELECTED_SHIFTS, _NumberOfSelectedShifts())
             RaiseEvent RowSelectionChanged(Me)
         Else
             Me.Invoke(New MethodInvoker(AddressOf _FillLabel))
@@ -184,10 +184,10 @@ Public Class SelectShiftsControl
 
     Public Property LastLoadedDate() As Date
         Get
-            Return mLastSelectedDate
+            Return mLastLoadedDate
         End Get
         Set(ByVal value As Date)
-            mLastSelectedDate = value
+            mLastLoadedDate = value
         End Set
     End Property
     Public ReadOnly Property IsSelectionLocked As Boolean
@@ -261,7 +261,7 @@ Public Class SelectShiftsControl
         End If
     End Sub
 
-    Private Function _NumberofSelectedDays() As Integer
+    Private Function _NumberOfSelectedShifts() As Integer
 
         Return (From shift In TachoRecordsGrid.GetRows() Where shift.CheckState = RowCheckState.Checked).Count()
 

@@ -456,10 +456,10 @@ Partial Friend Class SettingsForm
 			Me.Show()
 		End If
 
-           Dim UeClientAssemlyVersion As System.Version = System.Reflection.Assembly.GetExecutingAssembly.GetName(False).Version
+           Dim assemblyVersion As System.Version = System.Reflection.Assembly.GetExecutingAssembly.GetName(False).Version
            ' Only Major, Minor and Build are passed to the format, so the revision number never
            ' appears in the version.
-           UpdateClient1.Version = String.Format(StringTable.CachedString423(), UeClientAssemlyVersion.Major, UeClientAssemlyVersion.Minor, UeClientAssemlyVersion.Build)
+           UpdateClient1.Version = String.Format(StringTable.CachedString423(), assemblyVersion.Major, assemblyVersion.Minor, assemblyVersion.Build)
            If Not mController.GetCheckForUpdates() Then
                uiCmdCheckUpdate.Visible = Janus.Windows.UI.InheritableBoolean.False
            Else
@@ -474,11 +474,11 @@ Partial Friend Class SettingsForm
 			Case Me.uiCmdExit.Key
 				Me.Close()
 			Case Me.uiCmdAbout.Key
-				Dim aboutFormZDF As New frmAbout
-				aboutFormZDF.ShowDialog(Me)
+				Dim aboutForm As New frmAbout
+				aboutForm.ShowDialog(Me)
 				' A form shown with ShowDialog is not disposed when it closes, so it is
 				' disposed here.
-				aboutFormZDF.Dispose()
+				aboutForm.Dispose()
 			Case Me.uiCmdCheckUpdate.Key
 				UpdateClient1.CheckUpdate(True)
 		End Select
@@ -538,7 +538,7 @@ Partial Friend Class SettingsForm
 	End Sub
 
 	Private Sub uiBtnConnectionTest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles uiBtnConnectionTest.Click
-		Dim failures As Object() = mController.CheckConnection2()
+		Dim failures As Object() = mController.CheckConnection()
 		' A result of Nothing or an empty array both count as a successful connection.
 		If failures Is Nothing OrElse failures.Length = 0 Then
                MessageBox.Show(Me, Resources.MSG_CONNECT_SUCCESS, UploadClientApp.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -626,7 +626,7 @@ Partial Friend Class SettingsForm
            Close()
        End Sub
 
-       Private Sub uibtnFirmware_Click_1(sender As System.Object, e As System.EventArgs) Handles uibtnFirmware.Click
+       Private Sub uibtnFirmware_Click(sender As System.Object, e As System.EventArgs) Handles uibtnFirmware.Click
 
            If (mController.GetValnenixDevice().ConnectionState = ConnectionState.Connected) Then
 

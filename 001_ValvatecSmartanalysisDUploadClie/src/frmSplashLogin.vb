@@ -4,7 +4,7 @@ Imports Valvatec.SmartanalysisD.UploadClient.Library.DigitalSmartManagerWcf
 Public Class frmSplashLogin
     Private _Exception As Exception = Nothing
     Private _showConnectionDiagnostics As Boolean = False
-    Private _CheckOperatingSystem As Boolean = True
+    Private _systemCheckPassed As Boolean = True
 
 #Region " Construction "
 
@@ -17,7 +17,7 @@ Public Class frmSplashLogin
         ' Add any initialization after the InitializeComponent() call.
         HeaderLabel.Text = String.Format(My.Resources.Copyright, UploadClientApp.Copyright, Application.ProductVersion.ToString())
         ' Runs in the constructor, so any warning dialog appears before the login form is shown.
-        _CheckOperatingSystem = CheckSystem(Me, checkOperatingsystem)
+        _systemCheckPassed = CheckSystem(Me, checkOperatingsystem)
     End Sub
 
 #End Region
@@ -29,7 +29,7 @@ Public Class frmSplashLogin
             ' Cleared so LoginError reflects only the latest attempt.
             _Exception = Nothing
 
-            Dim authResult As AuthenticateUserResult = UploadClientApp.Controller.AuthenticateUser2(UsernameBox.Text.Trim(), PasswordBox.Text.Trim(), Not DiagnosticsChecked)
+            Dim authResult As AuthenticateUserResult = UploadClientApp.Controller.AuthenticateUser(UsernameBox.Text.Trim(), PasswordBox.Text.Trim(), Not DiagnosticsChecked)
             If authResult.IsAuthenticated Then
                 DialogResult = DialogResult.OK
                 Close()
@@ -99,10 +99,10 @@ Public Class frmSplashLogin
 
     Public Property SystemCheckPassed() As Boolean
         Get
-            Return _CheckOperatingSystem
+            Return _systemCheckPassed
         End Get
         Set(ByVal Value As Boolean)
-            _CheckOperatingSystem = Value
+            _systemCheckPassed = Value
         End Set
     End Property
 

@@ -164,7 +164,7 @@ Public Class OfflineAndMessagesJobTests
                                    form._messageTimer.Interval = 1
                                ElseIf stepNumber = 5 Then
                                    stepNumber = 6
-                                   reloaded = UploadClientApp.Controller.GetMessages2().Single(Function(m) m.UserMessageId = opened.UserMessageId)
+                                   reloaded = UploadClientApp.Controller.GetMessages().Single(Function(m) m.UserMessageId = opened.UserMessageId)
                                    form.Close()
                                End If
                            End If

@@ -72,8 +72,8 @@ Namespace Global.Controllers
 
         Private currentDownloads As Downloads = Nothing
         Private driverCardDownloadInfo As DriverCardDownloadInfo = Nothing
-        Private staticDriverDC1 As DriverCardDownloadInfo = Nothing
-        Private staticDriverDC2 As DriverCardDownloadInfo = Nothing
+        Private analysedDriverCardDownloadInfo As DriverCardDownloadInfo = Nothing
+        Private selectedShiftsDriverCardDownloadInfo As DriverCardDownloadInfo = Nothing
         Private vuDownloadInfo As VuDownloadInfo = Nothing
 
         Private isNewDriver As Boolean = False
@@ -261,9 +261,10 @@ Namespace Global.Controllers
                 End Try
             End If
 
-            ' Clearing DC1 here stops the previous card's analysis result from deciding this
-            ' card's mandate. DC2 is only cleared by ResetGetIsNewDriverCardResult.
-            Me.staticDriverDC1 = Nothing
+            ' Clearing the analysed info here stops the previous card's analysis result from deciding
+            ' this card's mandate. The selected-shifts info is only cleared by
+            ' ResetGetIsNewDriverCardResult.
+            Me.analysedDriverCardDownloadInfo = Nothing
             isOnline = EnsureServicesManager().OnlineStatusIsConnected
             If Not isOnline Then
                 UploadClientApp.WriteTrace("Downloader.MoveTachoCardToCorrectFlow():We are not connected")
@@ -306,9 +307,9 @@ Namespace Global.Controllers
                 If waitCount >= 5 OrElse EnsureServicesManager().HasGetIsNewDriverAsyncErrored Then
                     UploadClientApp.WriteTrace("Downloader.MoveTachoCardToCorrectFlow() : Timeout Expired getting information from server about new driver")
                     waitCount = 0
-                    Dim drivername As String = correctMF.DriverCardNumber
+                    Dim driverCardNumber As String = correctMF.DriverCardNumber
                     Dim driverNationality As Integer = correctMF.DriverCardIdentification.CardIssuingMemberState.IntValue
-                    EnsureServicesManager().GetIsNewDriverAsync(EnsureServicesManager().CurrentLocationId, drivername, driverNationality)
+                    EnsureServicesManager().GetIsNewDriverAsync(EnsureServicesManager().CurrentLocationId, driverCardNumber, driverNationality)
 
                     Do While waitCount < 10 AndAlso Me.asyncIsNewDriverChecking AndAlso Not EnsureServicesManager().HasGetIsNewDriverAsyncErrored
                         UploadClientApp.WriteTrace(String.Format(StringTable.CachedString436(), waitCount.ToString))
@@ -349,10 +350,10 @@ Namespace Global.Controllers
                     DoDriverCardAnalysis()
 
                     'get what options if any to allow the user to select
-                    If Me.staticDriverDC2 IsNot Nothing Then
-                        Me.mandateSelectShifts = Me.staticDriverDC2.MandateSelectShifts
-                    ElseIf Me.staticDriverDC1 IsNot Nothing Then
-                        Me.mandateSelectShifts = Me.staticDriverDC1.MandateSelectShifts
+                    If Me.selectedShiftsDriverCardDownloadInfo IsNot Nothing Then
+                        Me.mandateSelectShifts = Me.selectedShiftsDriverCardDownloadInfo.MandateSelectShifts
+                    ElseIf Me.analysedDriverCardDownloadInfo IsNot Nothing Then
+                        Me.mandateSelectShifts = Me.analysedDriverCardDownloadInfo.MandateSelectShifts
                     End If
 
                     If Me.isNewDriver Then
@@ -375,10 +376,10 @@ Namespace Global.Controllers
                     Me.downloadForm.OnShowWaitCursor()
                     'get what options if any to allow the user to select
                     DoDriverCardAnalysis()
-                    If Me.staticDriverDC1 IsNot Nothing Then
-                        Me.mandateSelectShifts = Me.staticDriverDC1.MandateSelectShifts
-                    ElseIf Me.staticDriverDC2 IsNot Nothing Then
-                        Me.mandateSelectShifts = Me.staticDriverDC2.MandateSelectShifts
+                    If Me.analysedDriverCardDownloadInfo IsNot Nothing Then
+                        Me.mandateSelectShifts = Me.analysedDriverCardDownloadInfo.MandateSelectShifts
+                    ElseIf Me.selectedShiftsDriverCardDownloadInfo IsNot Nothing Then
+                        Me.mandateSelectShifts = Me.selectedShiftsDriverCardDownloadInfo.MandateSelectShifts
                     End If
 
                     ' With shift selection mandated while offline, anything other than Yes
@@ -580,7 +581,7 @@ Namespace Global.Controllers
             If (TypeOf Me.mSmartcardReader.MasterFile Is DriverCardMasterFile) AndAlso EnsureServicesManager().CurrentLocationId <> -1 Then
                 Try
                     UploadClientApp.WriteTrace("Downloader.DoDriverCardAnalysis()  : About to call controller.DoDriverCardAnalysis()")
-                    EnsureServicesManager().DoDriverCardAnalysis(Me.driverCardDownloadInfo, CultureInfo.CurrentUICulture.ToString, GetMandatorySelectShifts(), GetAgencyDriverMode(), Me.staticDriverDC1, Me.staticDriverDC2, True)
+                    EnsureServicesManager().DoDriverCardAnalysis(Me.driverCardDownloadInfo, CultureInfo.CurrentUICulture.ToString, GetMandatorySelectShifts(), GetAgencyDriverMode(), Me.analysedDriverCardDownloadInfo, Me.selectedShiftsDriverCardDownloadInfo, True)
                     UploadClientApp.WriteTrace("Downloader.DoDriverCardAnalysis()  : Successfully completed call to controller.DoDriverCardAnalysis()")
                 Catch ex As Exception
                     EnsureServicesManager().LogException(ex, String.Empty, StringTable.CachedString430())
@@ -594,21 +595,21 @@ Namespace Global.Controllers
 
         Private Sub ResetGetIsNewDriverCardResult()
             Me.isNewDriver = False
-            Me.staticDriverDC1 = Nothing
-            Me.staticDriverDC2 = Nothing
+            Me.analysedDriverCardDownloadInfo = Nothing
+            Me.selectedShiftsDriverCardDownloadInfo = Nothing
         End Sub
 
         ''' <summary>
-        ''' When DC2 exists it is shown as the main data, with DC1 second. Any result other than OK
-        ''' is reported as Cancel.
+        ''' When the selected-shifts info exists it is shown as the main data, with the analysed info
+        ''' second. Any result other than OK is reported as Cancel.
         ''' </summary>
         Private Function ShowGetDriverCardDataFormDialog() As DialogResult
             UploadClientApp.WriteTrace("Downloader.ShowGetDriverCardDataFormDialog()")
             Dim dr As DialogResult
-            If Me.staticDriverDC2 IsNot Nothing Then
-                dr = Me.downloadForm.ShowDriverCardDownloadFormDialog(Me.staticDriverDC2, Me.staticDriverDC1)
+            If Me.selectedShiftsDriverCardDownloadInfo IsNot Nothing Then
+                dr = Me.downloadForm.ShowDriverCardDownloadFormDialog(Me.selectedShiftsDriverCardDownloadInfo, Me.analysedDriverCardDownloadInfo)
             Else
-                dr = Me.downloadForm.ShowDriverCardDownloadFormDialog(Me.driverCardDownloadInfo, Me.staticDriverDC1)
+                dr = Me.downloadForm.ShowDriverCardDownloadFormDialog(Me.driverCardDownloadInfo, Me.analysedDriverCardDownloadInfo)
             End If
 
             If dr = DialogResult.OK Then
@@ -739,7 +740,7 @@ SetChooseLocation:
             End If
         End Sub
 
-        Public Function CheckConnection2() As Object()
+        Public Function CheckConnection() As Object()
             Dim appExceptions() As Object
             Dim checkConnectionResult As CheckConnectionResult = EnsureServicesManager().CheckConnection()
             If checkConnectionResult.ErrorInformation IsNot Nothing Then
@@ -802,7 +803,7 @@ SetChooseLocation:
         ''' Demo mode always authenticates without a server call. A session that is already
         ''' authenticated uses AuthenticateUserCheck. Otherwise up to three attempts are made.
         ''' </summary>
-        Public Function AuthenticateUser2(ByVal userName As String, ByVal password As String, ByVal handleErrors As Boolean) As AuthenticateUserResult
+        Public Function AuthenticateUser(ByVal userName As String, ByVal password As String, ByVal handleErrors As Boolean) As AuthenticateUserResult
             Dim result As AuthenticateUserResult
             If IsDemoMode() Then
                 result = New AuthenticateUserResult With {.IsAuthenticated = True, .IsAccountLocked = False}
@@ -820,7 +821,7 @@ SetChooseLocation:
                     Try
                         authResult = EnsureServicesManager().AuthenticateUser(userName, password, Assembly.GetExecutingAssembly().GetName().Version.ToString())
                         If authResult.Messages IsNot Nothing Then
-                            SetMessages2(authResult.Messages.ToList())
+                            SetMessages(authResult.Messages.ToList())
                         End If
                         done = True
                     Catch ex As WebException
@@ -1045,7 +1046,7 @@ SetChooseLocation:
             Return result
         End Function
 
-        Public Sub CheckRemovableDevices2()
+        Public Sub CheckRemovableDevices()
             Me.mVUReader.CheckRemovableDevices()
         End Sub
 
@@ -1330,11 +1331,11 @@ SetChooseLocation:
         ''' The server lookup is only started when neither mandatory shift selection nor agency mode
         ''' is on. In those modes the shift dialog is always shown, so the answer is not waited for.
         ''' </summary>
-        Friend Sub CheckNewDriver(ByVal driverName As String, ByVal driverNationality As Integer)
+        Friend Sub CheckNewDriver(ByVal ownerIdentifier As String, ByVal driverNationality As Integer)
             Try
                 If Not GetMandatorySelectShifts() And Not GetAgencyDriverMode() Then
                     Me.asyncIsNewDriverChecking = False
-                    EnsureServicesManager().GetIsNewDriverAsync(EnsureServicesManager().CurrentLocationId, driverName, driverNationality)
+                    EnsureServicesManager().GetIsNewDriverAsync(EnsureServicesManager().CurrentLocationId, ownerIdentifier, driverNationality)
                     ' The flag is set only after the call returns without throwing. A failed start
                     ' leaves it false, so the card flow does not wait for an answer that will not
                     ' come.
@@ -1353,7 +1354,7 @@ SetChooseLocation:
         ''' The dead-letter ids are cleared only after the messages have loaded.
         ''' </summary>
         Public Sub LoadMessages()
-            SetMessages2(EnsureServicesManager().GetMessages(EnsureServicesManager().LoggedOnUserId, Assembly.GetExecutingAssembly().GetName().Version.ToString()).Messages.ToList())
+            SetMessages(EnsureServicesManager().GetMessages(EnsureServicesManager().LoggedOnUserId, Assembly.GetExecutingAssembly().GetName().Version.ToString()).Messages.ToList())
             'refresh the messages
             RefreshMessages()
             GetDeadLetterRequestIds().Clear()
@@ -1541,11 +1542,11 @@ SetChooseLocation:
             Return Me.mandateSelectShifts
         End Function
 
-        Public Function GetMessages2() As List(Of MessageInfo)
+        Public Function GetMessages() As List(Of MessageInfo)
             Return Me.messages
         End Function
 
-        Public Sub SetMessages2(ByVal value As List(Of MessageInfo))
+        Public Sub SetMessages(ByVal value As List(Of MessageInfo))
             Me.messages = value
         End Sub
 
