@@ -31,10 +31,8 @@ Public Class ChooseLocationDialog
         'If it is not an internal installation
         If Not UploadClientApp.Controller.isInternalLanvirel() Then
 
-            Dim ope = UploadClientApp.Controller.EnsureServicesManager().OperatorDepotInfos.Values
-
             'we want to sort them
-            Dim sorted = From depot As Library.DigitalSmartManagerWcf.DepotInfo In DirectCast(ope, System.Collections.Generic.IEnumerable(Of Library.DigitalSmartManagerWcf.DepotInfo)).AsEnumerable()
+            Dim sorted = From depot As Library.DigitalSmartManagerWcf.DepotInfo In UploadClientApp.Controller.EnsureServicesManager().OperatorDepotInfos.Values
                          Order By depot.Name
 
             DepotsBindingSource.DataSource = sorted.ToList()

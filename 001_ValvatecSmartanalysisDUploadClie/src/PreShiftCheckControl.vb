@@ -135,11 +135,9 @@ Public Class PreShiftCheckControl
         Next
 
         ' Only messages inside the criteria bounds, inclusive at both ends, are kept. Messages
-        ' of type 1005 are left out.
-        Dim _r_AnalysisMessageDataEnumerable = Me.DriverCardInfo.AnalysisMessages.Where(Function(n) (n.MessageDateTime >= Me._dtmCriteriaDrivingDateFrom) AndAlso (n.MessageDateTime <= Me._dtmCriteriaDrivingDateTo) AndAlso n.WorkingPeriodMessageTypeId <> 1005).[Select](Function(n) New ReportAnalysisMessage With {.DateTime = n.MessageDateTime.Value, .Description = n.FullText, .MessageType = Utilities.GetWorkingPeriodMessageType(n.WorkingPeriodMessageTypeId)})
-
-        ' Materialised once, so every subreport request gets the same list.
-        _r_AnalysisMessageDataList = _r_AnalysisMessageDataEnumerable.ToList()
+        ' of type 1005 are left out. Materialised once, so every subreport request gets the same
+        ' list.
+        _r_AnalysisMessageDataList = Me.DriverCardInfo.AnalysisMessages.Where(Function(n) (n.MessageDateTime >= Me._dtmCriteriaDrivingDateFrom) AndAlso (n.MessageDateTime <= Me._dtmCriteriaDrivingDateTo) AndAlso n.WorkingPeriodMessageTypeId <> 1005).[Select](Function(n) New ReportAnalysisMessage With {.DateTime = n.MessageDateTime.Value, .Description = n.FullText, .MessageType = Utilities.GetWorkingPeriodMessageType(n.WorkingPeriodMessageTypeId)}).ToList()
 
         _reportViewerForm = New frmReportViewer
 

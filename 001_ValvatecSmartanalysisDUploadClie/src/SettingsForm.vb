@@ -214,18 +214,18 @@ Partial Friend Class SettingsForm
            Dim profile As Valnenix.digiDevice.StandardDownloadProfile = DeviceConfigurationGet(Of Valnenix.digiDevice.StandardDownloadProfile)(StringTable.CachedString421())
 
            'Get vehicle activity
-           chkActivities.Checked = (profile.Trep02 <> CType(0, VUDownloadOptions.TREP02))
+           chkActivities.Checked = (profile.Trep02 <> VUDownloadOptions.TREP02.Off)
            ' Trep02 holds the activities range: 0 means activities are off, 254 selects "since
            ' last download", 255 selects "all", and 253 selects "last days" without a day count.
            ' Any other value is the day count itself. For example, 28 checks rdbLastDays and puts
            ' 28 in nudDayToDownLoad.
-           If profile.Trep02 = CType(254, VUDownloadOptions.TREP02) Then
+           If profile.Trep02 = VUDownloadOptions.TREP02.Since Then
                rdbSinceLastDownload.Checked = True
-           ElseIf profile.Trep02 = CType(253, VUDownloadOptions.TREP02) Then
+           ElseIf profile.Trep02 = VUDownloadOptions.TREP02.VULast Then
                rdbLastDays.Checked = True
-           ElseIf profile.Trep02 = CType(255, VUDownloadOptions.TREP02) Then
+           ElseIf profile.Trep02 = VUDownloadOptions.TREP02.All Then
                rdbAllActivities.Checked = True
-           ElseIf profile.Trep02 <> CType(0, VUDownloadOptions.TREP02) Then
+           ElseIf profile.Trep02 <> VUDownloadOptions.TREP02.Off Then
                rdbLastDays.Checked = True
                ' NumericUpDown throws if Value lies outside its Minimum..Maximum, so a day count
                ' stored on the device must fit the range the control was given.
@@ -247,18 +247,18 @@ Partial Friend Class SettingsForm
            Dim canSelectDownloadRange As Boolean = device.IsFeatureSupported(Valnenix.digiDevice.Feature.DownloadDateRange)
            Dim downloadOptions As Valnenix.digiDevice.VUDownloadOptions.Options = device.VUDownloadOptions.Custom
 
-           chkActivities.Checked = (downloadOptions.TREP02 <> CType(0, VUDownloadOptions.TREP02))
+           chkActivities.Checked = (downloadOptions.TREP02 <> VUDownloadOptions.TREP02.Off)
            ' This is the same decoding as the digital signature path, applied to the older
            ' VUDownloadOptions.Custom storage. For 0 only chkActivities changes, and the radio
            ' buttons keep their previous state.
            Select Case downloadOptions.TREP02
-               Case CType(254, VUDownloadOptions.TREP02)
+               Case VUDownloadOptions.TREP02.Since
                    rdbSinceLastDownload.Checked = True
-               Case CType(253, VUDownloadOptions.TREP02)
+               Case VUDownloadOptions.TREP02.VULast
                    rdbLastDays.Checked = True
-               Case CType(255, VUDownloadOptions.TREP02)
+               Case VUDownloadOptions.TREP02.All
                    rdbAllActivities.Checked = True
-               Case CType(0, VUDownloadOptions.TREP02)
+               Case VUDownloadOptions.TREP02.Off
 
                Case Else
                    rdbLastDays.Checked = True
@@ -292,18 +292,18 @@ Partial Friend Class SettingsForm
 
            ' Get VU activities
            If rdbAllActivities.Checked Then
-               profile.Trep02 = CType(255, Valnenix.digiDevice.VUDownloadOptions.TREP02)
+               profile.Trep02 = Valnenix.digiDevice.VUDownloadOptions.TREP02.All
            ElseIf rdbLastDays.Checked Then
                profile.Trep02 = CType(Convert.ToInt32(nudDayToDownLoad.Value), Valnenix.digiDevice.VUDownloadOptions.TREP02)
            ElseIf rdbSinceLastDownload.Checked Then
-               profile.Trep02 = CType(254, Valnenix.digiDevice.VUDownloadOptions.TREP02)
+               profile.Trep02 = Valnenix.digiDevice.VUDownloadOptions.TREP02.Since
            End If
 
            'TREP02 can be set to 0x00 (none), 0x01..0x09f (days -1 = latest activity),
            'when downloading this in a single file(the FileGenerationMode in the TREP04 is set to 0x00(single
            '        file))
            'Possible values: 0xfe = "Since last download", 0xff = "all data"
-           If Not chkActivities.Checked Then profile.Trep02 = CType(0, Valnenix.digiDevice.VUDownloadOptions.TREP02)
+           If Not chkActivities.Checked Then profile.Trep02 = Valnenix.digiDevice.VUDownloadOptions.TREP02.Off
 
            ' Get Profile TREPs 
            Dim bytes(4) As Byte
@@ -338,13 +338,13 @@ Partial Friend Class SettingsForm
 
            Dim downloadOptions As Valnenix.digiDevice.VUDownloadOptions = device.VUDownloadOptions
            If Not chkActivities.Checked Then
-               downloadOptions.Custom.TREP02 = CType(0, Valnenix.digiDevice.VUDownloadOptions.TREP02)
+               downloadOptions.Custom.TREP02 = Valnenix.digiDevice.VUDownloadOptions.TREP02.Off
            ElseIf rdbSinceLastDownload.Checked Then
-               downloadOptions.Custom.TREP02 = CType(254, Valnenix.digiDevice.VUDownloadOptions.TREP02)
+               downloadOptions.Custom.TREP02 = Valnenix.digiDevice.VUDownloadOptions.TREP02.Since
            ElseIf rdbLastDays.Checked Then
                downloadOptions.Custom.TREP02 = CType(Convert.ToInt32(nudDayToDownLoad.Value), Valnenix.digiDevice.VUDownloadOptions.TREP02)
            ElseIf rdbAllActivities.Checked Then
-               downloadOptions.Custom.TREP02 = CType(255, Valnenix.digiDevice.VUDownloadOptions.TREP02)
+               downloadOptions.Custom.TREP02 = Valnenix.digiDevice.VUDownloadOptions.TREP02.All
            End If
 
            downloadOptions.Custom.TREP03 = CType(chkEventsAndFaults.Checked, Valnenix.System.Bit)

@@ -39,7 +39,7 @@ Public Class StartTests
                                LogIn(window, "operator", "secret")
                            ElseIf TypeOf window Is ChooseLocationDialog Then
                                Dim combo As ComboBox = DirectCast(window, ChooseLocationDialog).LocationComboBox
-                               depots.AddRange(From item In DirectCast(combo, ComboBox).Items Select combo.GetItemText(item))
+                               depots.AddRange(From item In combo.Items Select combo.GetItemText(item))
                                DirectCast(window, ChooseLocationDialog).OkButton.PerformClick()
                            ElseIf TypeOf window Is MessagesForm Then
                                window.Close()

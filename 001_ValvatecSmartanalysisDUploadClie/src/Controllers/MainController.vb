@@ -530,7 +530,7 @@ Namespace Global.Controllers
                     .DepotId = Me.driverCardDownloadInfo.DownloadDepotId,
                     .DigitalFileContents = Me.driverCardDownloadInfo.DriverCardMasterFile.Contents,
                     .OriginalFilename = Me.driverCardDownloadInfo.OriginalFilename,
-                    .SourceDeviceType = 1,
+                    .SourceDeviceType = DigitalSmartManagerWcf.SourceDeviceType.Reader,
                     .IsAgencyDriver = Me.driverCardDownloadInfo.IsAgencyDriver,
                     .IsSelectedTachoRecordInfos = GetAgencyDriverMode(),
                     .TachoRecordInfos = CType(IIf(GetAgencyDriverMode(), Valvatec.SmartanalysisD.UploadClient.Library.Utilities.GetTachoRecordInfoArray(Me.driverCardDownloadInfo.FilteredTachoRecords), Nothing), TachoRecordInfo()),
