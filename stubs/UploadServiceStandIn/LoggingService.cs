@@ -1,4 +1,4 @@
-// Stand-in for the remote logging service (004's ILoggingService): records each entry it receives as one
+// Stand-in for the remote logging service (the trace listener's ILoggingService): records each entry it receives as one
 // file log-<time>-<n>.txt in the records folder: the operation and fields on the first lines, then the message.
 using System;
 using System.Diagnostics;

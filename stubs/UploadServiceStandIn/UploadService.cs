@@ -1,4 +1,4 @@
-// Stand-in for the remote upload service (006's IDigitalSmartManagerService): a user table (one account locked),
+// Stand-in for the remote upload service (the upload library's IDigitalSmartManagerService): a user table (one account locked),
 // two depots, two messages (one mandatory, one to acknowledge), the drivers' hours analysis of the card bytes it is
 // sent, and every queued upload recorded in the records folder as upload-<time>-<n>.ddd (the bytes) and .txt (the
 // request's fields and the card's driver). A driver is new until a card of theirs has been uploaded.

@@ -12,8 +12,8 @@ using Xunit;
 namespace DigiDevice.Tests
 {
 	/// <summary>
-	/// The program's digivu jobs, through the reader (005) as MainController starts it and through the
-	/// device as SettingsForm and FirmwareProgress use it, against the digivu stand-in.
+	/// The program's digivu jobs, through its digivu reader as MainController starts it and through
+	/// the device as SettingsForm and FirmwareProgress use it, against the digivu stand-in.
 	/// </summary>
 	public class JobTests
 	{
