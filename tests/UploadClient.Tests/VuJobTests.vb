@@ -174,7 +174,8 @@ Public Class VuJobTests
 
     ''' <summary>
     ''' Open file: a VU file is queued as a VU upload once the location is confirmed, and nothing when
-    ''' it is not; opening several files queues each, the driver card too, as VU uploads.
+    ''' it is not; opening several files queues each, the driver card too, as VU uploads, and one gone
+    ''' before it is read shows a read error and stops none of the others.
     ''' </summary>
     <Fact>
     Public Sub OpenedFilesAreQueuedForTheConfirmedLocation()
@@ -184,8 +185,9 @@ Public Class VuJobTests
         File.WriteAllBytes(Path.Combine(folder, name & "-no.ddd"), VuFile)
         File.WriteAllBytes(Path.Combine(folder, name & "-vu.ddd"), VuFile)
         File.WriteAllBytes(Path.Combine(folder, name & "-card.ddd"), CardFile)
+        File.WriteAllBytes(Path.Combine(folder, name & "-gone.ddd"), VuFile)
         Dim choices As String() = {Path.Combine(folder, name & "-no.ddd"), Path.Combine(folder, name & "-vu.ddd"),
-                                   """" & Path.Combine(folder, name & "-card.ddd") & """ """ & Path.Combine(folder, name & "-vu.ddd") & """"}
+                                   """" & Path.Combine(folder, name & "-gone.ddd") & """ """ & Path.Combine(folder, name & "-card.ddd") & """ """ & Path.Combine(folder, name & "-vu.ddd") & """"}
         Dim opened As Integer = 0
         Dim confirmations As New List(Of String)
         Try
@@ -196,6 +198,7 @@ Public Class VuJobTests
                                    Choose(window, choices(opened - 1))
                                ElseIf text IsNot Nothing AndAlso text <> LibraryResources.PROMPT_CLOSE_DOWNLOADER Then
                                    confirmations.Add(text)
+                                   If confirmations.Count = 3 Then File.Delete(Path.Combine(folder, name & "-gone.ddd"))
                                    window.DialogResult = If(confirmations.Count = 1, DialogResult.No, DialogResult.Yes)
                                ElseIf Drive(window) OrElse TypeOf window IsNot DownloadForm Then
                                ElseIf Uploads(name).Count = 3 Then
@@ -208,7 +211,8 @@ Public Class VuJobTests
                            End Sub)
             Assert.Equal({String.Format(LibraryResources.PROMPT_FILE_OPEN_WARNING, name & "-no.ddd", Environment.NewLine, "North depot", Environment.NewLine),
                           String.Format(LibraryResources.PROMPT_FILE_OPEN_WARNING, name & "-vu.ddd", Environment.NewLine, "North depot", Environment.NewLine),
-                          String.Format(LibraryResources.PROMPT_MULTI_FILE_OPEN_WARNING, 2, Environment.NewLine, "North depot", Environment.NewLine)}, confirmations)
+                          String.Format(LibraryResources.PROMPT_MULTI_FILE_OPEN_WARNING, 3, Environment.NewLine, "North depot", Environment.NewLine),
+                          String.Format(LibraryResources.ERRMSG_CARD_READ_ERROR, Path.Combine(folder, name & "-gone.ddd"))}, confirmations)
             Dim queued = Uploads(name).Select(Function(f) File.ReadAllLines(f)).ToList()
             Assert.Equal({name & "-card.ddd", name & "-vu.ddd", name & "-vu.ddd"}, queued.Select(Function(lines) lines.Single(Function(l) l.StartsWith("OriginalFilename: ")).Substring(18)).OrderBy(Function(f) f, StringComparer.Ordinal))
             Assert.All(queued, Sub(lines)

@@ -258,6 +258,7 @@ Namespace Global.Controllers
                     Me.downloadForm.OnSmartcardReadComplete()
                 Catch ex As Exception
                     EnsureServicesManager().LogException(ex, String.Empty, StringTable.CachedString430())
+                    Throw
                 End Try
             End If
 
@@ -285,6 +286,7 @@ Namespace Global.Controllers
                 ElseIf dr = DialogResult.Cancel Then
                     Exit Sub
                 End If
+                isOnline = EnsureServicesManager().OnlineStatusIsConnected
             End If
 
             If Me.asyncIsNewDriverChecking Then
@@ -786,6 +788,7 @@ SetChooseLocation:
                         errorForm.ShowDialog()
                         loggedIn = False
                     Else
+                        splash.Dispose()
                         Throw ex
                     End If
                 End Try
@@ -931,7 +934,7 @@ SetChooseLocation:
             Dim workingFileName As String
             Dim fsRaw As FileStream = Nothing
 
-            If TypeOf Me.mVUReader.MasterFile Is DedicatedFile Then
+            If TypeOf Me.mVUReader.MasterFile Is VUDownloadMasterFile Then
                 Dim vUMasterFile As VUDownloadMasterFile = TryCast(Me.mVUReader.MasterFile, VUDownloadMasterFile)
                 vehicleRegNo = vUMasterFile.VehicleRegistrationNumber.ToString()
                 vehicleIdentificationNo = vUMasterFile.VehicleIdentificationNumber
@@ -1206,10 +1209,10 @@ SetChooseLocation:
                     currentFileName = fileName
                     sourceInfo = New DigitalTachoFileReaderSourceDeviceInfo()
                     sourceInfo.FileName = fileName
-                    fileReader = New DigitalTachoFileReader(sourceInfo)
-                    openedFile = CType(fileReader.Read(), MasterFile)
-                    sourceInfo.TachoFileType = DigitalFile.GetSmartcardOrVUFileTypeFromContents(openedFile.Contents)
                     Try
+                        fileReader = New DigitalTachoFileReader(sourceInfo)
+                        openedFile = CType(fileReader.Read(), MasterFile)
+                        sourceInfo.TachoFileType = DigitalFile.GetSmartcardOrVUFileTypeFromContents(openedFile.Contents)
                         Select Case sourceInfo.TachoFileType
                             Case TachoFileType.VehicleUnit
                                 Dim vuFileReader As New VehicleUnitFileReader(sourceInfo)
@@ -1264,7 +1267,7 @@ SetChooseLocation:
                                 End If
                                 Me.downloadForm.UpdateVUReadProgress(New FileReadProgressEventArgs(DirectCast(Nothing, String), FileReadState.ReadInProgress, progress))
                             Else
-                                MessageBox.Show(Me.downloadForm, String.Format(LibraryResources.ERRMSG_INVALID_CARD_TYPE_ERROR, dlg.FileName), UploadClientApp.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                                MessageBox.Show(Me.downloadForm, String.Format(LibraryResources.ERRMSG_INVALID_CARD_TYPE_ERROR, fileName), UploadClientApp.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             End If
                         Else
                             Me.downloadForm.UpdateVUReadProgress(New FileReadProgressEventArgs(DirectCast(Nothing, String), FileReadState.ReadInProgress, progress))
@@ -1289,6 +1292,11 @@ SetChooseLocation:
                             MessageBox.Show(Me.downloadForm, String.Format(LibraryResources.ERRMSG_CARD_READ_ERROR, currentFileName), UploadClientApp.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                         End If
                         Me.downloadForm.Refresh()
+                    Finally
+                        If fileReader IsNot Nothing Then
+                            fileReader.Dispose()
+                            fileReader = Nothing
+                        End If
                     End Try
                 Next
                 Me.downloadForm.OnDeviceReadComplete(New DeviceReadCompleteEventArgs(filesRead.Count))
@@ -1300,7 +1308,6 @@ SetChooseLocation:
                 End If
                 QueueVUDownloads()
                 dlg.Dispose()
-                fileReader.Dispose()
             End If
         End Sub
 #End Region
