@@ -275,6 +275,7 @@ Friend Class DownloadForm
                 messageViewForm.Messages = mandatoryMessages
 
                 messageViewForm.ShowDialog(Me)
+                messageViewForm.Dispose()
             End If
         End If
 
