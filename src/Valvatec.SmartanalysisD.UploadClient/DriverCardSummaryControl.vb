@@ -251,7 +251,7 @@ Public Class DriverCardSummaryControl
             ' MaxDate and the default week.
             If Me.m_DriverCardDownloadInfo.AllDates IsNot Nothing AndAlso Me.m_DriverCardDownloadInfo.AllDates.Length > 0 Then
                 startDate = Utilities.GetFixedWeekStart(Me.m_DriverCardDownloadInfo.AllDates(Me.m_DriverCardDownloadInfo.AllDates.Length - 1))
-                endDate = startDate.AddDays(6)
+                endDate = startDate.AddDays(7)
 
                 Me.uiDateDrivingDate.DropDownCalendar.BoldedDates = Me.m_DriverCardDownloadInfo.AllDates
                 ' MaxDate is first widened to today so the range stays valid while MinDate moves
@@ -259,10 +259,10 @@ Public Class DriverCardSummaryControl
                 Me.uiDateDrivingDate.MaxDate = Date.Today
                 Me.uiDateDrivingDate.MinDate = Me.m_DriverCardDownloadInfo.AllDates(0)
                 Me.uiDateDrivingDate.MaxDate = Me.m_DriverCardDownloadInfo.AllDates(Me.m_DriverCardDownloadInfo.AllDates.Length - 1)
-                Me.uiDateDrivingDate.Value = Utilities.GetFixedWeekStart(Me.m_DriverCardDownloadInfo.AllDates(Me.m_DriverCardDownloadInfo.AllDates.Length - 1))
+                Me.uiDateDrivingDate.Value = New DateTime(Math.Max(startDate.Ticks, Me.uiDateDrivingDate.MinDate.Ticks))
             Else
                 startDate = Utilities.GetFixedWeekStart(Date.Today)
-                endDate = startDate.AddDays(6)
+                endDate = startDate.AddDays(7)
 
                 ' Dim x(0) creates a one-element array holding DateTime.MinValue, not an empty
                 ' array.
