@@ -40,16 +40,20 @@ Public Class FirmwareProgress
 
         AddHandler DeviceManager.Devices.DeviceConnected, AddressOf DeviceManager_DeviceConnected
 
-        Dim timeout As DateTime = DateTime.Now.AddSeconds(60)
-        Do While Not deviceIsConnected
-            System.Windows.Forms.Application.DoEvents()
-            Thread.Sleep(100)
+        Try
+            Dim timeout As DateTime = DateTime.Now.AddSeconds(60)
+            Do While Not deviceIsConnected
+                System.Windows.Forms.Application.DoEvents()
+                Thread.Sleep(100)
 
-            If DateTime.Now > timeout Then
-                'Timeout reached, exit with exception
-                Throw New ApplicationException("Should not have a timeout here")
-            End If
-        Loop
+                If DateTime.Now > timeout Then
+                    'Timeout reached, exit with exception
+                    Throw New ApplicationException("Should not have a timeout here")
+                End If
+            Loop
+        Finally
+            RemoveHandler DeviceManager.Devices.DeviceConnected, AddressOf DeviceManager_DeviceConnected
+        End Try
     End Function
 
     Private Sub DeviceManager_DeviceConnected(sender As Object,
@@ -69,6 +73,7 @@ Public Class FirmwareProgress
     Private Sub UpdateFirmware(sender As Object, e As EventArgs) Handles Me.Shown
         ProgressLabel.Text = String.Empty
         ProgressBarFirmware.Style = Windows.Forms.ProgressBarStyle.Blocks
+        CloseButton.Enabled = False
 
         Dim FileHandle As Integer = 0
 
@@ -147,8 +152,14 @@ Public Class FirmwareProgress
                                 MessageBoxButtons.OK,
                                 MessageBoxIcon.Error,
                                 MessageBoxDefaultButton.Button1)
-                ProgressBarFirmware.Style = Windows.Forms.ProgressBarStyle.Blocks
+            Else
+                MessageBox.Show(ex.Message,
+                                Me.Text,
+                                MessageBoxButtons.OK,
+                                MessageBoxIcon.Error,
+                                MessageBoxDefaultButton.Button1)
             End If
+            ProgressBarFirmware.Style = Windows.Forms.ProgressBarStyle.Blocks
         Finally
             ' Enabling on every path lets FormClosing allow the dialog to close.
             CloseButton.Enabled = True
