@@ -51,6 +51,7 @@ Public Class MessageSummaryControl
         If Not _currentMessageForm.Visible Then
 
             If (_currentMessageForm IsNot Nothing) Then
+                _currentMessageForm.Dispose()
                 _currentMessageForm = New MessagesForm
                 _currentMessageForm.Messages = New List(Of MessageInfo)()
             End If
