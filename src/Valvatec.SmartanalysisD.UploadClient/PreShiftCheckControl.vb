@@ -162,6 +162,7 @@ Public Class PreShiftCheckControl
         ' before the dialog starts processing subreports.
         AddHandler _reportViewerForm.ReportViewer.LocalReport.SubreportProcessing, AddressOf OnSubreportProcessing
         _reportViewerForm.ShowDialog()
+        _reportViewerForm.Dispose()
 
     End Sub
 
