@@ -322,7 +322,7 @@ Namespace ROOT.CIMV2
         <Browsable(False), DesignerSerializationVisibilityAttribute(DesignerSerializationVisibility.Hidden)> _
         Public ReadOnly Property ExecutablePathIsNull() As Boolean
             Get
-                If Me.ppc_privateLateBound(StringTable.CachedString493()) Is Nothing Then
+                If Me.ppc_privateLateBound(StringTable.CachedString492()) Is Nothing Then
                     Return True
                 Else
                     Return False
@@ -356,7 +356,7 @@ Namespace ROOT.CIMV2
         <Browsable(False), DesignerSerializationVisibilityAttribute(DesignerSerializationVisibility.Hidden)> _
         Public ReadOnly Property HandleIsNull() As Boolean
             Get
-                If Me.ppc_privateLateBound(StringTable.CachedString495()) Is Nothing Then
+                If Me.ppc_privateLateBound(StringTable.CachedString494()) Is Nothing Then
                     Return True
                 Else
                     Return False
@@ -1368,7 +1368,7 @@ Namespace ROOT.CIMV2
         End Function
 
         Private Function ShouldSerializeExecutionState() As Boolean
-            If (Me.ExecutablePathIsNull = False) Then
+            If (Me.ppc_privateLateBound(StringTable.CachedString493()) IsNot Nothing) Then
                 Return True
             Else
                 Return False
@@ -1376,7 +1376,7 @@ Namespace ROOT.CIMV2
         End Function
 
         Private Function ShouldSerializeHandleCount() As Boolean
-            If (Me.HandleIsNull = False) Then
+            If (Me.ppc_privateLateBound(StringTable.CachedString495()) IsNot Nothing) Then
                 Return True
             Else
                 Return False
