@@ -547,6 +547,7 @@ Partial Friend Class SettingsForm
                Dim exceptionsList As Exception() = Array.ConvertAll(Of Object, Exception)(failures, Function(s As Object) DirectCast(s, Exception))
                Dim dlg As New TestMessageBoxForm(exceptionsList)
 			dlg.ShowDialog()
+			dlg.Dispose()
 		End If
 	End Sub
 
@@ -630,7 +631,7 @@ Partial Friend Class SettingsForm
 
            If (mController.GetValnenixDevice().ConnectionState = ConnectionState.Connected) Then
 
-               ' Any exception during the firmware steps ends the handler without a message.
+               ' Any exception during the firmware steps ends the handler with an error message.
                Try
                    ' Check if filesReading
 
@@ -652,6 +653,7 @@ Partial Friend Class SettingsForm
                            If device.FreeBlocks() < 5 Then
 
                                MessageBox.Show(Resources.PROMPT_DIGIVU_LOWSPACE, Resources.WORD_PLEASE_WAIT, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+                               Return
 
                            End If
                        End If
@@ -680,8 +682,12 @@ Partial Friend Class SettingsForm
                                    ' FirmwareUpdate stays True only while the modal progress
                                    ' dialog is open.
                                    mController.GetValnenixDevice().FirmwareUpdate = True
-                                   dlg.ShowDialog()
-                                   mController.GetValnenixDevice().FirmwareUpdate = False
+                                   Try
+                                       dlg.ShowDialog()
+                                   Finally
+                                       mController.GetValnenixDevice().FirmwareUpdate = False
+                                       dlg.Dispose()
+                                   End Try
                                Else
 
                                    MessageBox.Show(Resources.PROMPT_FIRMWARE_NOT_VALID, Resources.WORD_FIRMWARE_ERROR, MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
@@ -689,7 +695,8 @@ Partial Friend Class SettingsForm
                            End If
                        End If
                    End If
-               Catch
+               Catch ex As Exception
+                   MessageBox.Show(ex.Message, Resources.WORD_FIRMWARE_ERROR, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                End Try
            End If
 

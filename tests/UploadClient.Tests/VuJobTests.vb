@@ -173,6 +173,55 @@ Public Class VuJobTests
     End Sub
 
     ''' <summary>
+    ''' A digivu with too little space, even after the space check, is not updated: the settings say so
+    ''' and ask for no firmware file.
+    ''' </summary>
+    <Fact>
+    Public Sub DigivuWithoutSpaceGetsNoFirmware()
+        Dim sdCard As String = Path.Combine(Path.GetTempPath(), "vu-sd-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(sdCard)
+        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        probe.Start()
+        Dim port As Integer = DirectCast(probe.LocalEndpoint, Net.IPEndPoint).Port
+        probe.Stop()
+        Dim digivu As Process = Process.Start(New ProcessStartInfo("mono", String.Format("""{0}"" {1} ""{2}"" --blocks 4", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DigivuStandIn.exe"), port, sdCard)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim firmwareAsked As Boolean = False
+        Dim stage As Integer = 0
+        Dim messages As List(Of String)
+        Try
+            Assert.Contains("listening", digivu.StandardOutput.ReadLine())
+            messages = ProgramRun.Run(Sub(window)
+                                          If TypeOf window Is SettingsForm AndAlso stage = 1 Then
+                                              stage = 2
+                                              DirectCast(window, SettingsForm).uiTabContent.SelectedTab = DirectCast(window, SettingsForm).uiTabPageDevices
+                                              DirectCast(window, SettingsForm).uibtnFirmware.PerformClick()
+                                              window.Close()
+                                          ElseIf TypeOf Owner(window) Is OpenFileDialog Then
+                                              firmwareAsked = True
+                                              DirectCast(GetType(FileDialog).GetField("cancelButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Owner(window)), Button).PerformClick()
+                                          ElseIf Drive(window) Then
+                                          ElseIf ProgramRun.MessageText(window) IsNot Nothing Then
+                                              window.DialogResult = DialogResult.No
+                                          ElseIf TypeOf window Is DownloadForm AndAlso stage = 0 AndAlso Environment.GetEnvironmentVariable(ObveRix.Utilities.Hid.DevicesVariable) <> "127.0.0.1:" & port Then
+                                              Environment.SetEnvironmentVariable(ObveRix.Utilities.Hid.DevicesVariable, "127.0.0.1:" & port)
+                                          ElseIf TypeOf window Is DownloadForm AndAlso stage = 0 AndAlso UploadClientApp.Controller.GetValnenixDevice().ConnectionState = ConnectionState.Connected Then
+                                              stage = 1
+                                              UploadClientApp.Controller.ShowSettings()
+                                          ElseIf TypeOf window Is DownloadForm AndAlso stage = 2 Then
+                                              window.Close()
+                                          End If
+                                      End Sub)
+        Finally
+            Environment.SetEnvironmentVariable(ObveRix.Utilities.Hid.DevicesVariable, "")
+            digivu.Kill()
+            digivu.WaitForExit()
+            Directory.Delete(sdCard, True)
+        End Try
+        Assert.Contains(LibraryResources.PROMPT_DIGIVU_LOWSPACE, messages)
+        Assert.False(firmwareAsked)
+    End Sub
+
+    ''' <summary>
     ''' Open file: a VU file is queued as a VU upload once the location is confirmed, and nothing when
     ''' it is not; opening several files queues each, the driver card too, as VU uploads, and one gone
     ''' before it is read shows a read error and stops none of the others.
