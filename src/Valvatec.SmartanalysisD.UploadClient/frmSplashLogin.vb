@@ -132,8 +132,8 @@ Public Class frmSplashLogin
             Dim OS As System.OperatingSystem = Environment.OSVersion
 
             If Not OS Is Nothing Then
-                ' Version 6.0 matches this test, while 6.1 and 10.0 do not.
-                If OS.Version.Major <= 6 AndAlso OS.Version.Minor <= 0 Then
+                ' Versions up to 6.0 (5.1, 5.2, 6.0) match this test, while 6.1 and 10.0 do not.
+                If OS.Version.Major < 6 OrElse (OS.Version.Major = 6 AndAlso OS.Version.Minor <= 0) Then
 
                     Dim splash_check As New frmSplashSystemCheck()
                     ' The don't-show option is offered only once the fixed cutoff day has been
