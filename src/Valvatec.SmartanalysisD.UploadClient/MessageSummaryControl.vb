@@ -35,9 +35,9 @@ Public Class MessageSummaryControl
         ' key order set in the designer.
         e.Row.Cells("Status").ImageIndex = CInt(e.Row.Cells("Status").Value)
 
-        If UploadClientApp.Controller.UserMessageIdExported.Contains(row.UserMessageId) Then
-            ' Index 4 is the fifth image in MessageIcons. Rows that were not exported keep the
-            ' default image.
+        If Not UploadClientApp.Controller.UserMessageIdExported.Contains(row.UserMessageId) Then
+            ' Index 4 is the fifth image in MessageIcons, the not-exported one. Rows that were
+            ' exported keep the default image.
             e.Row.Cells("FileExportStatus").ImageIndex = 4
         End If
 

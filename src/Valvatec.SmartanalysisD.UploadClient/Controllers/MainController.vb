@@ -1567,7 +1567,7 @@ SetChooseLocation:
 
         ''' <summary>
         ''' Ids of the messages whose file was exported. Nothing adds to it yet, so the message grid
-        ''' keeps the default export icon.
+        ''' shows every message as not exported.
         ''' </summary>
         Friend ReadOnly UserMessageIdExported As New List(Of Long)
 
