@@ -145,7 +145,12 @@ Friend Class UploadClientApp : Implements IDisposable
             Exit Sub
         Catch ex As Exception
             MessageBox.Show(Library.Properties.Resources.ERROR_FAILED_TO_START, Caption, MessageBoxButtons.OK, MessageBoxIcon.Error)
-            sController.EnsureServicesManager().LogException(ex, String.Empty, StringTable.CachedString322())
+            ' Without a controller nobody is logged in, so the error is logged anonymously.
+            If sController Is Nothing Then
+                Library.UploadClientServicesManager.LogAnonymousException(ex, String.Empty, StringTable.CachedString322())
+            Else
+                sController.EnsureServicesManager().LogException(ex, String.Empty, StringTable.CachedString322())
+            End If
             Exit Sub
         Finally
             ' Runs on every path, including the early exit after a config failure.
