@@ -208,13 +208,13 @@ Public Class SelectShiftsControl
     End Property
 
     ''' <summary>
-    ''' Return True if exactly one shift is checked
+    ''' Return True if the checked shifts all have the same journey type
     ''' </summary>
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public ReadOnly Property HasSingleJourneyType As Boolean
         Get
-            Return (From shift In TachoRecordsGrid.GetRows() Where shift.IsChecked).AsEnumerable().Select(Function(shift) CType(shift.DataRow, TachoRecord).JourneyType.Distinct().ToList()).Count() = 1
+            Return (From shift In TachoRecordsGrid.GetRows() Where shift.IsChecked).AsEnumerable().Select(Function(shift) CType(shift.DataRow, TachoRecord).JourneyType).Distinct().Count() = 1
         End Get
     End Property
 
