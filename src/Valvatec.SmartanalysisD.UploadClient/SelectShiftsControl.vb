@@ -232,7 +232,7 @@ Public Class SelectShiftsControl
             Dim record As TachoRecord = gridRow.DataRow
             If (gridRow.IsChecked AndAlso record IsNot Nothing) Then
                 record.IsSelected = True
-            Else
+            ElseIf record IsNot Nothing Then
                 record.IsSelected = False
             End If
         Next
