@@ -58,8 +58,8 @@ Public Class MessageDisplayControl
     End Sub
 
     Private Sub MessageDisplayControl_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
-        ' Skipped at height 0, for example when minimised.
-        If Me.ContentSplitter.Height > 0 Then
+        ' Skipped at a height of 40 or less, for example when minimised.
+        If Me.ContentSplitter.Height > 40 Then
             Me.ContentSplitter.SplitterDistance = Me.ContentSplitter.Height - 40
         End If
     End Sub
