@@ -662,8 +662,8 @@ namespace Valvatec.SmartanalysisD.UploadClient.Library
       int tries = 0;
       bool done = false;
 
-      // When every attempt fails, the method returns normally with both outputs null; no exception
-      // reaches the caller. Callers cannot tell a failure from a reply that needed no analysis.
+      // When every attempt fails, the last attempt's exception reaches the caller, with both
+      // outputs null.
       while (!done && tries++ <= _retryCountLimit)
       {
         try
@@ -779,10 +779,10 @@ namespace Valvatec.SmartanalysisD.UploadClient.Library
                 ApplicationExceptions = new object[] { ex }
               }
             };
-            //...and return immediately
+            //...and rethrow, so the caller learns of the failure
             analysedCardDownloadInfo = null;
             selectedShiftsCardDownloadInfo = null;
-            return;
+            throw;
           }
         }
         catch (Exception ex)
@@ -799,10 +799,10 @@ namespace Valvatec.SmartanalysisD.UploadClient.Library
                 ApplicationExceptions = new object[] { ex }
               }
             };
-            //...and return immediately
+            //...and rethrow, so the caller learns of the failure
             analysedCardDownloadInfo = null;
             selectedShiftsCardDownloadInfo = null;
-            return;
+            throw;
           }
         }
       }
