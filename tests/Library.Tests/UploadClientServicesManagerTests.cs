@@ -172,6 +172,24 @@ namespace Library.Tests
         }
 
         [Fact]
+        public void DriverCardAnalysisReportsTheFailureWhenTheServiceIsDown()
+        {
+            UploadClientServicesManager manager = Shared.Value;
+            DriverCardDownloadInfo analysed = null, selected = null;
+            _standIn.Stop();
+            try
+            {
+                Assert.ThrowsAny<Exception>(() => manager.DoDriverCardAnalysis(CardDownload(NorthDepot), "en-GB", true, true, out analysed, out selected));
+                Assert.Null(analysed);
+                Assert.Null(selected);
+            }
+            finally
+            {
+                _standIn.Start();
+            }
+        }
+
+        [Fact]
         public void ShiftSelectionOfACardWithoutActivityHasNoShifts()
         {
             DriverCardDownloadInfo analysed, selected;

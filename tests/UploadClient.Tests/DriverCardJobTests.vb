@@ -27,12 +27,19 @@ Public Class DriverCardJobTests
         Dim card As New CardInReader()
         Dim messages As List(Of String) = Nothing
         Dim uploads As List(Of String) = RunWithCard(card, 10, Sub(dialog)
+                                                                   Dim grid As Janus.Windows.GridEX.GridEX = dialog._uiSelectShiftsControl.TachoRecordsGrid
+                                                                   grid.CurrentCell = Nothing
+                                                                   For row As Integer = 0 To grid.RowCount - 1
+                                                                       grid.Rows(row).Cells("__RowCheck").Value = True
+                                                                   Next
                                                                    dialog._uiDownloadNowButton.PerformClick()
                                                                End Sub, messages)
         Assert.Equal(String.Format(LibraryResources.MSG_NEW_DRIVER, TachoFileBuilder.FirstNames & " " & TachoFileBuilder.Surname, card.Number), messages.First())
         Dim upload As String = uploads.Single()
         Assert.Contains("Operation: QueueSmartcardUpload", upload)
         Assert.Contains("DepotId: 10", upload)
+        ' Every shift is ticked, all of the depot's journey type: the whole card goes, with no shift list.
+        Assert.Contains("TachoRecordInfos: 0", upload)
         ' The download date is written to the card, and the upload carries the date written.
         For Each image As Byte() In {File.ReadAllBytes(card.Path), File.ReadAllBytes(Path.ChangeExtension(card.UploadFile, ".ddd"))}
             Dim written As Byte() = DownloadDate(image)

@@ -126,6 +126,8 @@ Public Class OfflineAndMessagesJobTests
         Dim openedTab As String = Nothing
         Dim acknowledgeEnabled As Boolean = True
         Dim reloaded As MessageInfo = Nothing
+        Dim exportIcons As Integer() = Nothing
+        Dim displayHeight As Integer = 0
         ProgramRun.Run(Sub(window)
                            If TypeOf window Is MessagesForm Then
                                Dim tabs As Janus.Windows.UI.Tab.UITab = DirectCast(window, MessagesForm).UiTab1
@@ -136,6 +138,9 @@ Public Class OfflineAndMessagesJobTests
                                    stepNumber = 3
                                    openedTab = tabs.SelectedTab.Text
                                    Dim display As MessageDisplayControl = tabs.SelectedTab.Controls.OfType(Of MessageDisplayControl)().Single()
+                                   ' A window made very low leaves the message 20 pixels.
+                                   window.ClientSize = New Size(window.ClientSize.Width, window.ClientSize.Height - display.Height + 20)
+                                   displayHeight = display.Height
                                    display.ReadCheckBox.Checked = True
                                    display.AcknowledgeButton.PerformClick()
                                    acknowledgeEnabled = display.AcknowledgeButton.Enabled
@@ -157,6 +162,7 @@ Public Class OfflineAndMessagesJobTests
                                    Dim grid As Janus.Windows.GridEX.GridEX = form._uiMessageSummaryControl.MessageGrid
                                    Dim row As Integer = Array.FindIndex(grid.GetRows(), Function(r) CType(r.DataRow, MessageInfo).AcknowledgementRequired)
                                    opened = CType(grid.GetRows()(row).DataRow, MessageInfo)
+                                   exportIcons = grid.GetRows().Select(Function(r) r.Cells("FileExportStatus").ImageIndex).Distinct().ToArray()
                                    GetType(DataGridView).GetMethod("OnCellDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, {New DataGridViewCellEventArgs(0, row)})
                                ElseIf stepNumber = 3 Then
                                    ' The next message check, brought forward.
@@ -176,6 +182,9 @@ Public Class OfflineAndMessagesJobTests
         Assert.Equal(opened.HeaderText, openedTab)
         Assert.False(acknowledgeEnabled)
         Assert.NotEqual(opened.Status, reloaded.Status)
+        ' No message was exported: each shows the not-exported image.
+        Assert.Equal({4}, exportIcons)
+        Assert.Equal(20, displayHeight)
     End Sub
 
     ''' <summary>Logs in as the operator and keeps the first depot; False for any other window.</summary>
